@@ -40,7 +40,7 @@ namespace GsmLink
 		/// <summary>
 		/// Token sukcesu
 		/// </summary>
-		public const string SUCCESS = "OK";
+		public const string OK = "OK";
 
 		/// <summary>
 		/// Token błędu
@@ -55,7 +55,7 @@ namespace GsmLink
 		/// <summary>
 		/// Tokeny końcowe
 		/// </summary>
-		public static readonly string[] END_TOKENS = { SUCCESS, ERROR, PROMPT };
+		public static readonly string[] END_TOKENS = { OK, ERROR, PROMPT };
 		
 		#endregion
 

@@ -103,6 +103,11 @@ Partial Public Class SettingsFrm
 
 #Region " Windows Form Designer generated code "
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     ''' <summary>
     ''' This field is Nothing until something assigns it.
     ''' </summary>

@@ -10,7 +10,7 @@ Module RegistryHelpers
             Dim Path As String = FullPath.Substring(FullPath.IndexOf("\") + 1)
             Dim i As Integer = Path.LastIndexOf("\")
             Using Key As RegistryKey = Registry.LocalMachine.CreateSubKey(Path.Substring(0, i))
-                Key.SetValue(Path.Substring(i + 1), CStr(Value), RegistryValueKind.String)
+                Key.SetValue(Path.Substring(i + 1), "" & CStr(Value), RegistryValueKind.String)
             End Using
             Return True
         Catch ex As Exception

@@ -498,11 +498,11 @@ Partial Public Class SettingsFrm
 
     ''' <summary>
     ''' Sections are validated in order, and the first failing validation stops the rest, so
-    ''' later sections and the two startup flags are not stored. The result is False only when
-    ''' an exception is thrown; a validation that returns False still leaves the result True.
+    ''' later sections and the two startup flags are not stored. The result is True only when
+    ''' every section passed, so a refused value is never saved.
     ''' </summary>
     Private Function RetrieveParameters() As Boolean
-        RetrieveParameters = True
+        RetrieveParameters = False
         Try
             'Retrieve parameters
 
@@ -545,6 +545,7 @@ Partial Public Class SettingsFrm
             ' These two flags are stored only after every validation has passed.
             Parameters.CheckUpdateOnStartup = Me.CheckBox1.Checked
             Parameters.RunOnStartup = Me.StartUPInterface.Checked
+            RetrieveParameters = True
 
         Catch ex As Exception
             RetrieveParameters = False

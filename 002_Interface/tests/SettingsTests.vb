@@ -1,0 +1,278 @@
+''' <summary>
+''' The settings program's jobs, through its own module and windows, on Mono's registry.
+''' </summary>
+Public Class SettingsTests
+    Implements IDisposable
+
+    Private Const Service As String = "SYSTEM\CurrentControlSet\Services\HMTestService"
+
+    Public Sub New()
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\HealthMonitor", False)
+        Registry.LocalMachine.DeleteSubKeyTree("SYSTEM\CurrentControlSet\Services\HealthMonitor", False)
+        Using Run = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+            Run.DeleteValue("HealthMonitor", False)
+        End Using
+        Using Key = Registry.LocalMachine.CreateSubKey(Service)
+            Key.SetValue("DisplayName", "HM Test Service")
+            Key.SetValue("Start", 2)
+            Key.SetValue("ImagePath", "/usr/bin/hm-test-service")
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            window.Dispose()
+        Next
+        Parameters.LoadedDefaultParameters = False
+        Registry.LocalMachine.DeleteSubKeyTree(Service, False)
+    End Sub
+
+    Private Shared Function Saved(valuePath As String) As Object
+        Dim i = valuePath.LastIndexOf("\")
+        Using Key = Registry.LocalMachine.OpenSubKey("SOFTWARE\HealthMonitor\" & valuePath.Substring(0, i))
+            Return If(Key Is Nothing, Nothing, Key.GetValue(valuePath.Substring(i + 1)))
+        End Using
+    End Function
+
+    Private Shared Function OpenSettings() As SettingsFrm
+        Main.ShowSettings(Nothing, Nothing)
+        Application.DoEvents()
+        Return Main.form1
+    End Function
+
+    Private Shared Sub Leave(box As Control)
+        box.GetType().GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
+    End Sub
+
+    ' Brings the page holding the control to the front, as a user's click on its tab does.
+    Private Shared Sub ShowPage(Box As Control)
+        Dim Page As Control = Box
+        While Not TypeOf Page Is TabPage
+            Page = Page.Parent
+        End While
+        CType(Page.Parent, TabControl).SelectedTab = Page
+        Application.DoEvents()
+    End Sub
+
+    ' Right-clicks the node in the event filter tree and picks the one menu entry, which must read
+    ' Expected.
+    Private Shared Sub RightClick(Settings As SettingsFrm, Node As TreeNode, Expected As String)
+        ShowPage(Settings.TreeView2)
+        Node.EnsureVisible()
+        Cursor.Position = Settings.TreeView2.PointToScreen(New Drawing.Point(Node.Bounds.X + 2, Node.Bounds.Y + 2))
+        Settings.cntMenuEvent.GetType().GetMethod("OnPopup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Settings.cntMenuEvent, {EventArgs.Empty})
+        Dim Item = Settings.cntMenuEvent.MenuItems(0)
+        Assert.Equal(Expected, Item.Text)
+        Item.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartLoadsDefaultsAndLaterStartsReadTheSavedSettings()
+        Assert.False(Parameters.readParameters())
+        Parameters.loadDefaultParameters()
+        Assert.True(Parameters.LoadedDefaultParameters)
+        Dim Index = Enumerable.Range(0, Parameters.NumOfService + 1).First(Function(i) Parameters.ServiceArray(1, i) = "HM Test Service")
+        Assert.Equal("1", Parameters.ServiceArray(0, Index))
+
+        Assert.True(Parameters.writeParameters())
+        Assert.False(Parameters.LoadedDefaultParameters)
+        Assert.True(Parameters.CheckRunOnStartup())
+
+        Parameters.DiskThreshold = 0
+        Parameters.EventFiltersNumber = 0
+        Assert.True(Parameters.readParameters())
+        Assert.Equal(10, Parameters.DiskThreshold)
+        Assert.Equal(13, Parameters.EventFiltersNumber)
+        Assert.Contains("Perflib", Enumerable.Range(0, 13).Select(Function(i) Parameters.EventFilters(0, i)))
+        Assert.Equal("1", Saved("CheckService\ServiceList\HM Test Service"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsWindowShowsEveryPageFromTheRegistry()
+        Parameters.loadDefaultParameters()
+        Parameters.DiskThreshold = 25
+        Parameters.CPUThreshold = 70
+        Parameters.FilePatternsArray = {"*.log"}
+        Parameters.writeParameters()
+        Assert.True(Parameters.readParameters())
+
+        Dim Settings = OpenSettings()
+
+        Assert.Equal("25", Settings.CheckDiskValue.Text)
+        Assert.Equal(70, Settings.TrackBar1.Value)
+        Assert.Equal(9, Settings.TreeView2.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Event ID").Nodes.Count)
+        Assert.True(Settings.TreeView1.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "HM Test Service").Checked)
+        Assert.Equal({"*.log"}, Settings.ListBoxFilePattern.Items.Cast(Of String)())
+        Assert.NotEmpty(Settings.TreeViewFileSystem.Nodes)
+        Assert.False(Settings.ApplyButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub EditingFillsPresetsChecksValuesAndTurnsApplyOn()
+        Parameters.loadDefaultParameters()
+        Parameters.writeParameters()
+        Dim Settings = OpenSettings()
+
+        Settings.RadioButton13.Checked = True
+        Assert.Equal("86400", Settings.CheckDiskTime.Text)
+        Assert.True(Settings.ApplyButton.Enabled)
+
+        Using Answers As New Dialogs({"OK"}, {"OK", "4242"}, {"Yes"}, {"OK", "*.tmp"})
+            Settings.CheckDiskTime.Text = "soon"
+            Leave(Settings.CheckDiskTime)
+            Assert.Contains("Healthmonitor Interface: The value is incorrect", Answers.Seen)
+
+            Settings.TrackBar1.Value = 55
+            Settings.GetType().GetMethod("TrackBar1_Scroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Settings, {Settings.TrackBar1, EventArgs.Empty})
+            Assert.Equal("55", Settings.CheckCPUValue.Text)
+
+            Dim IDNode = Settings.TreeView2.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Event ID")
+            RightClick(Settings, IDNode, "Add Filter")
+            Dim Added = IDNode.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "4242")
+            RightClick(Settings, Added, "Delete Filter")
+            Assert.DoesNotContain(Added, IDNode.Nodes.Cast(Of TreeNode)())
+
+            ShowPage(Settings.ButtonAddFilePattern)
+            Settings.ButtonAddFilePattern.PerformClick()
+            Assert.Contains("*.tmp", Settings.ListBoxFilePattern.Items.Cast(Of String)())
+            Settings.ListBoxFilePattern.SelectedIndex = 0
+            Settings.ButtonRemoveFilePattern.PerformClick()
+            Assert.Empty(Settings.ListBoxFilePattern.Items)
+        End Using
+
+        ShowPage(Settings.Reload)
+        Settings.TreeView1.Nodes.Clear()
+        Settings.Reload.PerformClick()
+        Assert.Contains("HM Test Service", Settings.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+
+        Dim Root = Settings.TreeViewFileSystem.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "/")
+        Root.Expand()
+        Dim Tmp = Root.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "tmp")
+        Settings.ApplyButton.Enabled = False
+        Tmp.Checked = True
+        Assert.True(Settings.ApplyButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ApplyAndOkSaveValidSettingsAndRefuseWrongOnes()
+        Parameters.loadDefaultParameters()
+        Parameters.writeParameters()
+        Dim Settings = OpenSettings()
+
+        Using Answers As New Dialogs({"OK"}, {"No"})
+            Settings.CheckDiskTime.Text = "30"
+            Settings.ApplyButton.PerformClick()
+            Assert.Contains("HealthMonitor Interface: The Check Time value can't be < 60 sec !", Answers.Seen)
+            Assert.Equal("3600", Saved("CheckDisk\DiskCheckTime"))
+            Assert.True(Settings.ApplyButton.Enabled)
+
+            Settings.CheckDiskTime.Text = "7200"
+            Settings.StartUPInterface.Checked = False
+            Settings.ApplyButton.PerformClick()
+            Assert.Equal("7200", Saved("CheckDisk\DiskCheckTime"))
+            Assert.False(Parameters.CheckRunOnStartup())
+            Assert.False(Settings.ApplyButton.Enabled)
+
+            Settings.CheckMemoryValue.Text = "35"
+            Settings.OKbutton.PerformClick()
+            Assert.Equal("35", Saved("CheckMemory\MemoryThreshold"))
+            Assert.True(Settings.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithUnsavedDefaultsDisablesTheService()
+        Parameters.loadDefaultParameters()
+        Dim Settings = OpenSettings()
+
+        Using Answers As New Dialogs({"OK"})
+            Settings.CancelBtn.PerformClick()
+            Assert.Single(Answers.Seen)
+        End Using
+
+        Using Key = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\HealthMonitor")
+            Assert.Equal(4, Key.GetValue("Start"))
+        End Using
+        Assert.Null(Main.form1)
+    End Sub
+
+    <Fact>
+    Public Sub ProxyWindowShowsAndSavesTheProxySettings()
+        Parameters.loadDefaultParameters()
+        Parameters.ProxyAddress = "proxy.example"
+        Parameters.writeParameters()
+        Dim Settings = OpenSettings()
+
+        Settings.ProxyButton.PerformClick()
+        Dim Proxy = Application.OpenForms.OfType(Of ProxyCfg)().Single()
+        Assert.Equal("proxy.example", Proxy.Address.Text)
+        Proxy.Port.Text = "3128"
+        Proxy.CheckBox1.Checked = True
+        Proxy.OKbutton.PerformClick()
+
+        Using Answers As New Dialogs({"No"})
+            Settings.OKbutton.PerformClick()
+        End Using
+        Assert.Equal("3128", Saved("General\ProxyPort"))
+        Assert.Equal("True", Saved("General\ProxyAuthenticated"))
+    End Sub
+
+    ' Picks a file in one of the window's file dialogs, as the user's OK in that dialog does.
+    Private Shared Sub ChooseFile(Dialog As FileDialog, FileName As String)
+        Dialog.FileName = FileName
+        Dialog.GetType().GetMethod("OnFileOk", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dialog, {New ComponentModel.CancelEventArgs()})
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesTheTickedGroupsAndImportBringsThemBack()
+        Dim FileName = Path.Combine(Path.GetTempPath(), "hm-export.xml")
+        Parameters.loadDefaultParameters()
+        Parameters.DiskThreshold = 33
+        Parameters.writeParameters()
+
+        Main.ShowImportExport(Nothing, Nothing)
+        Dim Export = Main.form3
+        Export.CheckBox8.Checked = False
+        ChooseFile(Export.SaveFileDialog1, FileName)
+        Using Answers As New Dialogs({"OK"})
+            Export.Button1.PerformClick()
+            Assert.Contains("Healthmonitor: Export complete", Answers.Seen)
+        End Using
+        Dim Text = File.ReadAllText(FileName)
+        Assert.Contains("<Checks_Disk>", Text)
+        Assert.DoesNotContain("<E-Mail_Notification>", Text)
+        Export.Close()
+
+        Parameters.DiskThreshold = 5
+        Main.ShowImportExport(Nothing, Nothing)
+        Dim Import = Main.form3
+        Using Answers As New Dialogs({"Cancel"}, {"OK"})
+            ChooseFile(Import.OpenFileDialog1, FileName)
+            Import.RadioButton2.Checked = True
+            Assert.True(Import.CheckBox2.Checked)
+            Assert.False(Import.CheckBox8.Checked)
+            Import.Button1.PerformClick()
+            Assert.Contains("Healthmonitor: Import complete, please save the settings using Apply button", Answers.Seen)
+        End Using
+        Assert.Equal(33, Parameters.DiskThreshold)
+        Assert.True(Import.IsDisposed)
+        Assert.True(Main.form1.ApplyButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ImportRefusesAFileThatIsNotXml()
+        Dim FileName = Path.Combine(Path.GetTempPath(), "hm-export.txt")
+        File.WriteAllText(FileName, "RunOnStartup=True")
+        Parameters.loadDefaultParameters()
+        Main.ShowImportExport(Nothing, Nothing)
+        Dim Import = Main.form3
+
+        Using Answers As New Dialogs({"Cancel"}, {"OK"})
+            ChooseFile(Import.OpenFileDialog1, FileName)
+            Import.RadioButton2.Checked = True
+            Assert.Contains("Healthmonitor: Failed to load file", Answers.Seen)
+        End Using
+        Assert.True(Import.RadioButton1.Checked)
+    End Sub
+
+End Class

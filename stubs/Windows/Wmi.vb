@@ -33,10 +33,22 @@ Public Class SWbemServices
         Return items
     End Function
 
+    ' Only "select * from __InstanceCreationEvent where TargetInstance isa 'Win32_NTLogEvent'":
+    ' new entries of the event log (Mono's local event log here).
+    Public Function ExecNotificationQuery(ByVal strQuery As String) As Object
+        If Not Regex.IsMatch(strQuery, "__InstanceCreationEvent\s+where\s+TargetInstance\s+isa\s+'Win32_NTLogEvent'", RegexOptions.IgnoreCase) Then
+            Throw New COMException("Invalid query", &H80041017)
+        End If
+        Return New SWbemEventSource
+    End Function
+
     Private Shared Function Instances(ByVal className As String) As IEnumerable(Of Object)
         Select Case LCase(className)
             Case "win32_service" : Return Win32_Service.All()
             Case "win32_logicaldisk" : Return Win32_LogicalDisk.All()
+            Case "win32_computersystem" : Return {New Win32_ComputerSystem With {.Name = Environment.MachineName}}
+            Case "win32_operatingsystem" : Return {Win32_OperatingSystem.Now()}
+            Case "win32_processor" : Return {Win32_Processor.Now()}
         End Select
         Throw New COMException("Invalid class", &H80041010)
     End Function

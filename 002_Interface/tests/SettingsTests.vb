@@ -217,6 +217,55 @@ Public Class SettingsTests
         Assert.Equal("True", Saved("General\ProxyAuthenticated"))
     End Sub
 
+    <Fact>
+    Public Sub TestButtonsSendMailNetSendAndRunTheScript()
+        Dim Folder = Path.Combine(Path.GetTempPath(), "hm-buttons-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Dim Stubs = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/bin"))
+        Environment.SetEnvironmentVariable("PATH", Stubs & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("NET_SEND_LOG", Path.Combine(Folder, "netsend.log"))
+        Parameters.loadDefaultParameters()
+        Parameters.NotificationSMTPAuthenticated = False
+        Dim Settings = OpenSettings()
+        Settings.TxtSMTPServer.Text = "127.0.0.1"
+        Settings.TxtTo.Text = "admin@example.org"
+        Settings.TxtFrom.Text = "monitor@example.org"
+        Settings.TextBox4.Text = "ADMIN-PC"
+        Dim Script = Path.Combine(Folder, "notify.sh")
+        File.WriteAllText(Script, "#!/bin/sh" & vbLf & "echo ""$1"" > " & Path.Combine(Folder, "script.out") & vbLf)
+        Process.Start("chmod", "+x " & Script).WaitForExit()
+        Settings.ScriptNotificationPath.Text = Script
+        Settings.ScriptNotificationArguments.Text = "%S: %M"
+
+        Using Smtp As New Process()
+            Smtp.StartInfo = New ProcessStartInfo("/usr/bin/python3", "-u -m aiosmtpd -n -l 127.0.0.1:25") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            Smtp.Start()
+            Try
+                Threading.Thread.Sleep(1500)
+                Using Answers As New Dialogs({"OK"})
+                    ShowPage(Settings.Button1)
+                    Settings.Button1.PerformClick()
+                    Assert.Contains("HealthMonitor Interface: E-Mail Notification Test Completed Succesful !", Answers.Seen)
+                End Using
+            Finally
+                Smtp.Kill()
+            End Try
+            Assert.Contains("Subject: Healthmonitor - Notification", Smtp.StandardOutput.ReadToEnd())
+        End Using
+
+        ShowPage(Settings.Button2)
+        Settings.Button2.PerformClick()
+        ShowPage(Settings.TestScriptNotification)
+        Settings.TestScriptNotification.PerformClick()
+        Dim Until = Date.Now.AddSeconds(10)
+        While Not (File.Exists(Path.Combine(Folder, "netsend.log")) AndAlso File.Exists(Path.Combine(Folder, "script.out"))) AndAlso Date.Now < Until
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.Equal("ADMIN-PC Healthmonitor NET SEND Notification Test Completed Succesful !" & vbLf, File.ReadAllText(Path.Combine(Folder, "netsend.log")))
+        Assert.Equal("Script Notification Test: Test Completed Succesful !" & vbLf, File.ReadAllText(Path.Combine(Folder, "script.out")))
+        Directory.Delete(Folder, True)
+    End Sub
+
     ' Picks a file in one of the window's file dialogs, as the user's OK in that dialog does.
     Private Shared Sub ChooseFile(Dialog As FileDialog, FileName As String)
         Dialog.FileName = FileName

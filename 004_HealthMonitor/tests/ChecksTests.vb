@@ -95,10 +95,12 @@ Public Class ChecksTests
         Parameters.FileCheckSize = True
         Parameters.FileCheckIncludeSubdirectories = False
         InitCheckFile()
+        Thread.Sleep(1000) ' Mono's watchers start watching in the background.
         Try
             File.WriteAllText(Path.Combine(Watched, "notes.txt"), "x")
             File.WriteAllText(Path.Combine(Watched, "app.log"), "x")
-            WaitFor("Change Type: Object created")
+            ' Mono's watcher may raise only Changed for a file created and written at once.
+            WaitFor("File/Folder: " & Path.Combine(Watched, "app.log"))
             File.AppendAllText(Path.Combine(Watched, "app.log"), "more")
             WaitFor("Change Type: Object changed")
             ' Mono's watcher reports a rename as the old name deleted and the new one created.

@@ -39,8 +39,7 @@ Public MustInherit Class ServiceFixture
 
     ' Waits up to ten seconds for the log file channel to have written the text.
     Protected Sub WaitFor(Text As String)
-        Eventually(Function() Notifications().Contains(Text))
-        Assert.Contains(Text, Notifications())
+        Assert.True(Eventually(Function() Notifications().Contains(Text)), "Not notified: " & Text & vbLf & Notifications())
     End Sub
 
     ' Waits up to ten seconds for the condition.

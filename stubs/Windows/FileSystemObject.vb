@@ -6,38 +6,42 @@ Public Class FileSystemObject
     ' IOMode 1 = ForReading, 2 = ForWriting, 8 = ForAppending; Create makes a missing file.
     Public Function OpenTextFile(ByVal FileName As String, Optional ByVal IOMode As Integer = 1, Optional ByVal Create As Boolean = False) As TextStream
         If Not Create AndAlso Not File.Exists(FileName) Then Throw New FileNotFoundException("File not found", FileName)
-        Select Case IOMode
-            Case 1 : Return New TextStream(New StreamReader(FileName))
-            Case 2 : Return New TextStream(New StreamWriter(FileName, False))
-            Case Else : Return New TextStream(New StreamWriter(FileName, True))
-        End Select
+        If IOMode = 1 Then Return New TextStream(File.ReadAllText(FileName))
+        File.AppendAllText(FileName, "")
+        Return New TextStream(FileName, IOMode = 8)
     End Function
 
 End Class
 
-' Stand-in for the Scripting.TextStream that OpenTextFile returns.
+' Stand-in for the Scripting.TextStream that OpenTextFile returns. What is written goes to the file
+' in one piece on Close, so the checks' threads writing at the same time do not overwrite each other.
 Public Class TextStream
-    Private ReadOnly Reader As StreamReader
-    Private ReadOnly Writer As StreamWriter
+    Private Shared ReadOnly Writing As New Object
+    Private ReadOnly FileName As String
+    Private ReadOnly Appending As Boolean
+    Private ReadOnly Text As New Text.StringBuilder
 
-    Friend Sub New(ByVal reader As StreamReader)
-        Me.Reader = reader
+    Friend Sub New(ByVal content As String)
+        Text.Append(content)
     End Sub
 
-    Friend Sub New(ByVal writer As StreamWriter)
-        Me.Writer = writer
+    Friend Sub New(ByVal fileName As String, ByVal appending As Boolean)
+        Me.FileName = fileName
+        Me.Appending = appending
     End Sub
 
-    Public Sub WriteLine(Optional ByVal Text As String = "")
-        Writer.Write(Text & vbCrLf)
+    Public Sub WriteLine(Optional ByVal Line As String = "")
+        Text.Append(Line & vbCrLf)
     End Sub
 
     Public Function ReadAll() As String
-        Return Reader.ReadToEnd()
+        Return Text.ToString()
     End Function
 
     Public Sub Close()
-        If Reader IsNot Nothing Then Reader.Close()
-        If Writer IsNot Nothing Then Writer.Close()
+        If FileName Is Nothing Then Return
+        SyncLock Writing
+            If Appending Then File.AppendAllText(FileName, Text.ToString()) Else File.WriteAllText(FileName, Text.ToString())
+        End SyncLock
     End Sub
 End Class

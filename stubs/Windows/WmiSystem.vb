@@ -119,13 +119,18 @@ Public Class SWbemEventSource
     Public Function NextEvent(Optional ByVal iTimeoutMs As Integer = -1) As Object
         Dim waited As Integer = 0
         Do
-            For Each log As EventLog In EventLog.GetEventLogs()
-                Dim count As Integer = If(seen.ContainsKey(log.Log), seen(log.Log), 0)
-                If log.Entries.Count > count Then
-                    seen(log.Log) = count + 1
-                    Return New SWbemInstanceCreationEvent With {.TargetInstance = New Win32_NTLogEvent(log.Log, log.Entries(count))}
-                End If
-            Next
+            Try
+                For Each log As EventLog In EventLog.GetEventLogs()
+                    Dim count As Integer = If(seen.ContainsKey(log.Log), seen(log.Log), 0)
+                    If log.Entries.Count > count Then
+                        Dim instance As New Win32_NTLogEvent(log.Log, log.Entries(count))
+                        seen(log.Log) = count + 1
+                        Return New SWbemInstanceCreationEvent With {.TargetInstance = instance}
+                    End If
+                Next
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is NullReferenceException
+                ' An entry still being written is read again on the next look.
+            End Try
             If iTimeoutMs >= 0 AndAlso waited >= iTimeoutMs Then Throw New COMException("Timed out", &H80043001)
             Threading.Thread.Sleep(250)
             waited += 250

@@ -379,9 +379,9 @@ namespace GsmLink.Comm
 					do
 					{
 						byte[] data = serialPort.Read();
-						string ss = Encoding.ASCII.GetString(data);
-
-						sb.Append(ss);
+						// Read gives null when nothing arrived; the loop then waits on until the timeout.
+						if (data != null)
+							sb.Append(Encoding.ASCII.GetString(data));
 
 						// Oblicza czas trwania pętli
 						duration = DateTime.Now - startTime;

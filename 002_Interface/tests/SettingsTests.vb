@@ -248,7 +248,7 @@ Public Class SettingsTests
                     Assert.Contains("HealthMonitor Interface: E-Mail Notification Test Completed Succesful !", Answers.Seen)
                 End Using
             Finally
-                Smtp.Kill()
+                If Not Smtp.HasExited Then Smtp.Kill()
             End Try
             Assert.Contains("Subject: Healthmonitor - Notification", Smtp.StandardOutput.ReadToEnd())
         End Using
@@ -264,6 +264,46 @@ Public Class SettingsTests
         Assert.Equal("ADMIN-PC Healthmonitor NET SEND Notification Test Completed Succesful !" & vbLf, File.ReadAllText(Path.Combine(Folder, "netsend.log")))
         Assert.Equal("Script Notification Test: Test Completed Succesful !" & vbLf, File.ReadAllText(Path.Combine(Folder, "script.out")))
         Directory.Delete(Folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub TestPhoneShowsTheModemAndTestSmsSendsTheTestMessage()
+        Dim Folder = Path.Combine(Path.GetTempPath(), "hm-sms-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Dim Script = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/gsm-modem/gsm_modem.py"))
+        Dim Link = Path.Combine(Folder, "modem")
+        Dim Modem = Process.Start(New ProcessStartInfo("/usr/bin/python3", Script & " --link " & Link & " --sent " & Path.Combine(Folder, "sent.txt") & " --inbox " & Path.Combine(Folder, "inbox")) With {.UseShellExecute = False})
+        Try
+            Dim Until = Date.Now.AddSeconds(20)
+            While Not File.Exists(Link) AndAlso Date.Now < Until
+                Threading.Thread.Sleep(100)
+            End While
+            Environment.SetEnvironmentVariable("GSMLINK_COM3", Link)
+            Parameters.loadDefaultParameters()
+            Dim Settings = OpenSettings()
+            Settings.SMSNotificationComPort.Text = "COM3"
+            Settings.SMSNotificationReceiver.Text = "+4912345"
+
+            Using Answers As New Dialogs({"OK"}, {"OK"})
+                ShowPage(Settings.TestPhone)
+                Settings.TestPhone.PerformClick()
+                Assert.Contains("HealthMonitor Interface: Manufacturer: GsmLink" & vbCrLf & "Model: Modemstand-in" & vbCrLf & "Serial N.: 350000000000001" & vbCrLf, Answers.Seen)
+                Assert.True(Settings.Button3.Enabled)
+
+                Settings.Button3.PerformClick()
+                Until = Date.Now.AddSeconds(30)
+                While Answers.Seen.Count < 2 AndAlso Date.Now < Until
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+                Assert.Contains("Interface: Healthmonitor SMS Notification Test Completed Succesful !", Answers.Seen)
+            End Using
+            Dim Sent As New GsmLink.SmsMessage(File.ReadAllLines(Path.Combine(Folder, "sent.txt"))(0))
+            Assert.Equal("+4912345", Sent.PhoneNumber)
+            Assert.Equal("Healthmonitor SMS Notification Test Completed Succesful !", Sent.Text)
+        Finally
+            Modem.Kill()
+        End Try
     End Sub
 
     ' Picks a file in one of the window's file dialogs, as the user's OK in that dialog does.

@@ -302,6 +302,7 @@ Public Class SettingsTests
             Assert.Equal("+4912345", Sent.PhoneNumber)
             Assert.Equal("Healthmonitor SMS Notification Test Completed Succesful !", Sent.Text)
         Finally
+            If Main.form1 IsNot Nothing AndAlso Main.form1.device IsNot Nothing Then Main.form1.device.Stop()
             Modem.Kill()
         End Try
     End Sub

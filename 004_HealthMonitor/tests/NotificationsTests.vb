@@ -82,33 +82,8 @@ Public Class NotificationsTests
         Parameters.NotificationNETSENDEnabled = False
         Parameters.NotificationScriptEnabled = False
         SendNotification("Check CPU", "CPU busy", "High")
-        Using Log As New Diagnostics.EventLog("Application")
-            Assert.Contains(Log.Entries.Cast(Of EventLogEntry)(), Function(Entry) Entry.Source = "HealthMonitor" AndAlso Entry.Message.StartsWith("Failed to send mail"))
-        End Using
+        Assert.True(Eventually(Function() EventLogged(Function(Message) Message.StartsWith("Failed to send mail"))))
         Assert.Contains("Failed to send mail", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log.txt")))
-    End Sub
-
-    <Fact>
-    Public Sub SmsChannelSendsErrorToTheConfiguredNumber()
-        Dim Script = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/gsm-modem/gsm_modem.py"))
-        Dim Link = Path.Combine(Folder, "modem")
-        Dim Sent = Path.Combine(Folder, "sent.txt")
-        Dim Modem = Process.Start(New ProcessStartInfo("/usr/bin/python3", Script & " --link " & Link & " --sent " & Sent & " --inbox " & Path.Combine(Folder, "inbox")) With {.UseShellExecute = False})
-        Try
-            Assert.True(Eventually(Function() File.Exists(Link)))
-            Environment.SetEnvironmentVariable("GSMLINK_COM2", Link)
-            Parameters.NotificationLogFileEnabled = False
-            Parameters.NotificationSMSEnabled = True
-            Parameters.NotificationSMSComPort = "COM2"
-            Parameters.NotificationSMSReceiver = "+4912345"
-            SendNotification("Check Disk", "Disk C: full", "High")
-            Assert.True(Eventually(Function() File.Exists(Sent)))
-            Dim Message As New GsmLink.SmsMessage(File.ReadAllLines(Sent)(0))
-            Assert.Equal("+4912345", Message.PhoneNumber)
-            Assert.Equal("Error", Message.Text)
-        Finally
-            Modem.Kill()
-        End Try
     End Sub
 
     <Fact>

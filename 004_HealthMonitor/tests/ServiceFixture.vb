@@ -29,7 +29,11 @@ Public MustInherit Class ServiceFixture
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", Nothing)
-        Directory.Delete(Folder, True)
+        Try
+            Directory.Delete(Folder, True)
+        Catch ex As IOException
+            ' A child process still writing there; the temporary folder stays.
+        End Try
     End Sub
 
     ' What the log file channel has written so far.
@@ -37,14 +41,24 @@ Public MustInherit Class ServiceFixture
         Return If(File.Exists(Notified), File.ReadAllText(Notified), "")
     End Function
 
+    ' Whether the Application event log has an entry of HealthMonitor's like this; an entry still
+    ' being written counts as not there yet.
+    Protected Shared Function EventLogged(Message As Func(Of String, Boolean)) As Boolean
+        Try
+            Return Diagnostics.EventLog.Exists("Application") AndAlso New Diagnostics.EventLog("Application").Entries.Cast(Of EventLogEntry)().Any(Function(Entry) Entry.Source = "HealthMonitor" AndAlso Message(Entry.Message))
+        Catch ex As NullReferenceException
+            Return False
+        End Try
+    End Function
+
     ' Waits up to ten seconds for the log file channel to have written the text.
     Protected Sub WaitFor(Text As String)
         Assert.True(Eventually(Function() Notifications().Contains(Text)), "Not notified: " & Text & vbLf & Notifications())
     End Sub
 
-    ' Waits up to ten seconds for the condition.
-    Protected Shared Function Eventually(Condition As Func(Of Boolean)) As Boolean
-        Dim Until = Date.Now.AddSeconds(10)
+    ' Waits up to ten seconds, or as many as given, for the condition.
+    Protected Shared Function Eventually(Condition As Func(Of Boolean), Optional Seconds As Integer = 10) As Boolean
+        Dim Until = Date.Now.AddSeconds(Seconds)
         While Not Condition() AndAlso Date.Now < Until
             Thread.Sleep(100)
         End While

@@ -22,8 +22,8 @@ Public Class ServiceTests
         Assert.True(Eventually(Function() LogText().Split({"Stopping HealthMonitor"}, StringSplitOptions.None).Length > Before))
     End Sub
 
-    <Fact>
-    Public Sub ServiceStartsItsEnabledChecksAndStops()
+    ' Default settings with only the disk check on, failing every second, notified by rule 1.
+    Private Sub SaveFailingDiskCheck()
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\HealthMonitor", False)
         ' The service registered, as its installer does.
         Using Key = Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services\HealthMonitor")
@@ -40,6 +40,11 @@ Public Class ServiceTests
         Global.Interface.Parameters.NotificationRule = "1"
         Global.Interface.Parameters.NotificationLogFileEnabled = True
         Global.Interface.Parameters.NotificationLogFile = Notified
+    End Sub
+
+    <Fact>
+    Public Sub ServiceStartsItsEnabledChecksAndStops()
+        SaveFailingDiskCheck()
         Assert.True(Global.Interface.Parameters.writeParameters())
 
         StartService()
@@ -62,11 +67,43 @@ Public Class ServiceTests
         File.Delete(Notified)
         StartService()
         Try
-            Assert.True(Eventually(Function() Diagnostics.EventLog.Exists("Application") AndAlso New Diagnostics.EventLog("Application").Entries.Cast(Of EventLogEntry)().Any(Function(Entry) Entry.Message = "Error reading parameters, system is not checked")))
+            Assert.True(Eventually(Function() EventLogged(Function(Message) Message = "Error reading parameters, system is not checked")))
             Thread.Sleep(2000)
             Assert.Equal("", Notifications())
         Finally
             StopService()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServiceSendsErrorBySmsWhenACheckFails()
+        Dim Script = Path.GetFullPath(Path.Combine(Here, "../../../../../stubs/gsm-modem/gsm_modem.py"))
+        Dim Link = Path.Combine(Folder, "modem")
+        Dim Sent = Path.Combine(Folder, "sent.txt")
+        Dim Modem = Process.Start(New ProcessStartInfo("/usr/bin/python3", Script & " --link " & Link & " --sent " & Sent & " --inbox " & Path.Combine(Folder, "inbox")) With {.UseShellExecute = False})
+        Try
+            Assert.True(Eventually(Function() File.Exists(Link)))
+            Environment.SetEnvironmentVariable("GSMLINK_COM2", Link)
+            SaveFailingDiskCheck()
+            ' Opening the modem takes seconds: a longer period keeps one check's SMS from overlapping the next's.
+            Global.Interface.Parameters.DiskCheckTime = 8
+            Global.Interface.Parameters.ServiceCheckEnabled = False
+            Global.Interface.Parameters.NotificationSMSEnabled = True
+            Global.Interface.Parameters.NotificationSMSComPort = "COM2"
+            Global.Interface.Parameters.NotificationSMSReceiver = "+4912345"
+            Assert.True(Global.Interface.Parameters.writeParameters())
+
+            StartService()
+            Try
+                Assert.True(Eventually(Function() File.Exists(Sent), 40))
+            Finally
+                StopService()
+            End Try
+            Dim Message As New GsmLink.SmsMessage(File.ReadAllLines(Sent)(0))
+            Assert.Equal("+4912345", Message.PhoneNumber)
+            Assert.Equal("Error", Message.Text)
+        Finally
+            Modem.Kill()
         End Try
     End Sub
 

@@ -110,8 +110,9 @@ while True:
             if args.fail_send:
                 send("\r\nERROR\r\n")
                 continue
+            # The PDU is the hex after the last CR; lines typed before it are not part of it.
             with open(args.sent, "a") as f:
-                f.write(pdu.decode("ascii").strip() + "\n")
+                f.write(pdu.decode("ascii", "replace").split("\r")[-1].strip() + "\n")
             reference = (reference + 1) % 256
             send("\r\n+CMGS: %d\r\n\r\nOK\r\n" % reference)
             continue

@@ -303,6 +303,7 @@ Public Class SettingsTests
             Assert.Equal("Healthmonitor SMS Notification Test Completed Succesful !", Sent.Text)
         Finally
             If Main.form1 IsNot Nothing AndAlso Main.form1.device IsNot Nothing Then Main.form1.device.Stop()
+            Threading.Thread.Sleep(1500) ' the device's aborted threads end once their serial read returns
             Modem.Kill()
         End Try
     End Sub

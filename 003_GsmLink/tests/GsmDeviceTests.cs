@@ -24,6 +24,13 @@ namespace GsmLink.Tests
 			return device;
 		}
 
+		// Stop aborts the device's threads, which end once their serial read returns; the test host
+		// must not unload while they do.
+		private static void WaitForThreads()
+		{
+			System.Threading.Thread.Sleep(1500);
+		}
+
 		[Fact]
 		public void StartConnectsAndReadsTheDeviceAndStopDisconnects()
 		{
@@ -87,6 +94,7 @@ namespace GsmLink.Tests
 			Assert.True(queued.SendMessage("+4912345", "Disk C: Error"));
 			Assert.True(Eventually(() => { lock (succeeded) return succeeded.Count == 1; }));
 			queued.Stop();
+			WaitForThreads();
 			SmsMessage received = new SmsMessage(File.ReadAllLines(Sent)[2]);
 			Assert.Equal("+4912345", received.PhoneNumber);
 			Assert.Equal("Disk C: Error", received.Text);
@@ -140,6 +148,7 @@ namespace GsmLink.Tests
 			Assert.True(Eventually(() => !File.Exists(Path.Combine(Inbox, "3.pdu"))));
 			Assert.Contains(receiving.GetMessages(MessageStatus.All), m => m.Index == 3 && m.PhoneNumber == "27838890001");
 			receiving.Stop();
+			WaitForThreads();
 		}
 
 		[Fact]

@@ -817,6 +817,8 @@ namespace GsmLink
 				// it, but a ThreadAbortException is rethrown at the end of the catch, so the
 				// thread still ends.
 				this.notifyThread.Abort();
+				// Waits for the thread to end before its event is closed below.
+				this.notifyThread.Join(5000);
 				this.notifyThread = null;
 			}
 
@@ -824,6 +826,7 @@ namespace GsmLink
 			if (this.sendReceiveThread != null) 
 			{
 				this.sendReceiveThread.Abort();
+				this.sendReceiveThread.Join(5000);
 				this.sendReceiveThread = null;
 			}
 						

@@ -4,13 +4,20 @@
 ''' </summary>
 Module RegistryHelpers
 
+    'Key path and value name of a full path such as "HKLM\SOFTWARE\Key\ValueName"
+    Private Sub SplitPath(ByVal FullPath As String, ByRef KeyPath As String, ByRef ValueName As String)
+        Dim Path As String = FullPath.Substring(FullPath.IndexOf("\") + 1)
+        KeyPath = Path.Substring(0, Path.LastIndexOf("\"))
+        ValueName = Path.Substring(Path.LastIndexOf("\") + 1)
+    End Sub
+
     'Write a value as text, creating its key when needed
     Public Function WriteStringValue(ByVal FullPath As String, ByVal Value As Object) As Boolean
         Try
-            Dim Path As String = FullPath.Substring(FullPath.IndexOf("\") + 1)
-            Dim i As Integer = Path.LastIndexOf("\")
-            Using Key As RegistryKey = Registry.LocalMachine.CreateSubKey(Path.Substring(0, i))
-                Key.SetValue(Path.Substring(i + 1), "" & CStr(Value), RegistryValueKind.String)
+            Dim KeyPath As String = "", ValueName As String = ""
+            SplitPath(FullPath, KeyPath, ValueName)
+            Using Key As RegistryKey = Registry.LocalMachine.CreateSubKey(KeyPath)
+                Key.SetValue(ValueName, "" & CStr(Value), RegistryValueKind.String)
             End Using
             Return True
         Catch ex As Exception
@@ -41,10 +48,10 @@ Module RegistryHelpers
     'Delete one value given by its full path
     Public Function deleteValue(ByVal FullPath As String) As Boolean
         Try
-            Dim Path As String = FullPath.Substring(FullPath.IndexOf("\") + 1)
-            Dim i As Integer = Path.LastIndexOf("\")
-            Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(Path.Substring(0, i), True)
-                If Key IsNot Nothing Then Key.DeleteValue(Path.Substring(i + 1), False)
+            Dim KeyPath As String = "", ValueName As String = ""
+            SplitPath(FullPath, KeyPath, ValueName)
+            Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(KeyPath, True)
+                If Key IsNot Nothing Then Key.DeleteValue(ValueName, False)
             End Using
             Return True
         Catch ex As Exception

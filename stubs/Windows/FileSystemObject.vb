@@ -1,12 +1,11 @@
 ' Stand-in for the COM object Scripting.FileSystemObject (Windows Script Runtime): text files
-' opened for reading, writing or appending.
+' opened for writing or appending.
 <ProgId("Scripting.FileSystemObject")>
 Public Class FileSystemObject
 
-    ' IOMode 1 = ForReading, 2 = ForWriting, 8 = ForAppending; Create makes a missing file.
-    Public Function OpenTextFile(ByVal FileName As String, Optional ByVal IOMode As Integer = 1, Optional ByVal Create As Boolean = False) As TextStream
+    ' IOMode 2 = ForWriting, 8 = ForAppending; Create makes a missing file.
+    Public Function OpenTextFile(ByVal FileName As String, ByVal IOMode As Integer, Optional ByVal Create As Boolean = False) As TextStream
         If Not Create AndAlso Not File.Exists(FileName) Then Throw New FileNotFoundException("File not found", FileName)
-        If IOMode = 1 Then Return New TextStream(File.ReadAllText(FileName))
         File.AppendAllText(FileName, "")
         Return New TextStream(FileName, IOMode = 8)
     End Function
@@ -21,10 +20,6 @@ Public Class TextStream
     Private ReadOnly Appending As Boolean
     Private ReadOnly Text As New Text.StringBuilder
 
-    Friend Sub New(ByVal content As String)
-        Text.Append(content)
-    End Sub
-
     Friend Sub New(ByVal fileName As String, ByVal appending As Boolean)
         Me.FileName = fileName
         Me.Appending = appending
@@ -34,12 +29,7 @@ Public Class TextStream
         Text.Append(Line & vbCrLf)
     End Sub
 
-    Public Function ReadAll() As String
-        Return Text.ToString()
-    End Function
-
     Public Sub Close()
-        If FileName Is Nothing Then Return
         SyncLock Writing
             If Appending Then File.AppendAllText(FileName, Text.ToString()) Else File.WriteAllText(FileName, Text.ToString())
         End SyncLock

@@ -1,5 +1,3 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Test helper: answers the modal windows (MsgBox, InputBox, file dialogs) that the program opens
 ''' while a test drives it, in order, and keeps what each one said.
@@ -8,7 +6,7 @@ Friend Class Dialogs
     Implements IDisposable
 
     Private ReadOnly Answers As New Queue(Of String())
-    Private WithEvents Timer As New Timer With {.Interval = 50}
+    Private WithEvents Timer As New System.Windows.Forms.Timer With {.Interval = 50}
     Public ReadOnly Seen As New List(Of String)
 
     ''' <param name="replies">Each: the button to press, then optionally the text to type first.</param>

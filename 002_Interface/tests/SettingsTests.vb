@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The settings program's jobs, through its own module and windows, on Mono's registry.
 ''' </summary>

@@ -196,37 +196,37 @@ Public Class MSSQLLogging
             ' that name, not just tables. The reader is closed on both branches before
             ' UpdateSchema runs, because the connection cannot run another command while a reader
             ' is open. The Action text must match a Case label in UpdateSchema word for word.
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckCPU Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckCPU Table")
 
             'check if CheckDisk exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckDisk'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckDisk Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckDisk Table")
 
             'check if CheckEvent exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckEvent'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckEvent Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckEvent Table")
 
             'check if CheckMemory exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckMemory'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckMemory Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckMemory Table")
 
             'check if CheckService exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckService'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckService Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckService Table")
 
             'check if CheckFileSystem exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckFileSystem'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckFileSystem Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckFileSystem Table")
 
             'check if CheckCustom exist
             SQLCmd.CommandText = "USE " & QuoteDBName(Priv_Database) & "; SELECT count(*) AS NUM FROM [sysobjects] WHERE name='CheckCustom'"
             SQLRead = SQLCmd.ExecuteReader()
-            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else : SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckCustom Table")
+            If SQLRead.Read() And SQLRead.Item("NUM") = 1 Then SQLRead.Close() Else SQLRead.Close() : UpdateSchema(SQLConn, "Missing CheckCustom Table")
 
         Catch ex As Exception
             ' Failures end up only in LastLog. TestConnection still closes the connection and

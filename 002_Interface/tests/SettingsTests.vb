@@ -310,6 +310,38 @@ Public Class SettingsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TestConnectionButtonReportsTheLoginAndMakesTheDatabaseAndItsTables()
+        Dim Database = "HMTest" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim Tables = Function() SqlStandIn.Query("USE [" & Database & "]; SELECT count(*) AS NUM FROM [sysobjects] WHERE name LIKE 'Check%'").Single()(0)
+        Parameters.loadDefaultParameters()
+        Dim Settings = OpenSettings()
+        ShowPage(Settings.ButtonTestConnect)
+        Settings.TextBoxSqlServerName.Text = SqlStandIn.Setting("HM_SQL_SERVER")
+        Settings.TextBoxDBName.Text = Database
+        Settings.TextBoxSqlLoginAccount.Text = SqlStandIn.Setting("HM_SQL_LOGIN")
+        Settings.TextBoxSqlLoginPassword.Text = "wrong"
+        Using Answers As New Dialogs({"OK"})
+            Settings.ButtonTestConnect.PerformClick()
+            Assert.StartsWith("HealthMonitor Interface: SQL Server Connection Test Failed !" & vbCrLf & "System.Data.SqlClient.SqlException", Answers.Seen.Single())
+            Assert.Contains("Login failed for user '" & Settings.TextBoxSqlLoginAccount.Text & "'", Answers.Seen.Single())
+        End Using
+
+        Settings.TextBoxSqlLoginPassword.Text = SqlStandIn.Setting("HM_SQL_PASSWORD")
+        Using Answers As New Dialogs({"Yes"}, {"OK"}, {"OK"}, {"OK"})
+            Settings.ButtonTestConnect.PerformClick()
+            Assert.Equal({"Healthmonitor: Database doesn't exist, do you want to create it now ?", "Healthmonitor: Database created succesfully !", "Healthmonitor: DB structures created succesfully !", "HealthMonitor Interface: SQL Server Connection Test Completed Succesful !"}, Answers.Seen)
+        End Using
+        Assert.Equal(7, Tables())
+
+        SqlStandIn.Query("USE [" & Database & "]; DROP TABLE [CheckFileSystem]")
+        Using Answers As New Dialogs({"Yes"}, {"OK"})
+            Settings.ButtonTestConnect.PerformClick()
+            Assert.Equal({"Healthmonitor: Your DB schema need to be updated (Missing CheckFileSystem Table), do you want to do it now ?", "HealthMonitor Interface: SQL Server Connection Test Completed Succesful !"}, Answers.Seen)
+        End Using
+        Assert.Equal(7, Tables())
+    End Sub
+
     ' Picks a file in one of the window's file dialogs, as the user's OK in that dialog does.
     Private Shared Sub ChooseFile(Dialog As FileDialog, FileName As String)
         Dialog.FileName = FileName

@@ -107,4 +107,64 @@ Public Class ServiceTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ServiceLogsEveryCheckToSqlServerAndRunsOnWithoutIt()
+        Dim Database = SqlStandIn.NewDatabase()
+        Dim Watched = Path.Combine(Folder, "watched")
+        Directory.CreateDirectory(Watched)
+        Dim Script = Path.Combine(Folder, "backup.sh")
+        File.WriteAllText(Script, "#!/bin/sh" & vbLf & "echo Backup OK" & vbLf)
+        Process.Start("chmod", "+x " & Script).WaitForExit()
+        SaveFailingDiskCheck()
+        Global.Interface.Parameters.EventCheckEnabled = True
+        Global.Interface.Parameters.CPUCheckEnabled = True
+        Global.Interface.Parameters.CPUCheckTime = 1
+        Global.Interface.Parameters.MemoryCheckEnabled = True
+        Global.Interface.Parameters.MemoryCheckTime = 1
+        Global.Interface.Parameters.FileCheckEnabled = True
+        Global.Interface.Parameters.FoldersArray = {Watched}
+        Global.Interface.Parameters.FilePatternsArray = {"*.log"}
+        Global.Interface.Parameters.FileCheckFileName = True
+        Global.Interface.Parameters.FileCheckLastWrite = True
+        Global.Interface.Parameters.CustomCheck1Enabled = True
+        Global.Interface.Parameters.CustomCheck1FileName = Script
+        Global.Interface.Parameters.CustomCheck1Alias = "Backup"
+        Global.Interface.Parameters.CustomCheck1Time = 1
+        Global.Interface.Parameters.MSSQLEnabled = True
+        Global.Interface.Parameters.MSSQLServerName = SqlStandIn.Setting("HM_SQL_SERVER")
+        Global.Interface.Parameters.MSSQLDBName = Database
+        Global.Interface.Parameters.MSSQLLogin = SqlStandIn.Setting("HM_SQL_LOGIN")
+        Global.Interface.Parameters.MSSQLPassword = SqlStandIn.Setting("HM_SQL_PASSWORD")
+        Assert.True(Global.Interface.Parameters.writeParameters())
+        If Not Diagnostics.EventLog.SourceExists("HMApp") Then Diagnostics.EventLog.CreateEventSource("HMApp", "Application")
+        Dim Rows = Function(Table As String) SqlStandIn.Query("SELECT count(*) FROM [" & Database & "].[dbo].[" & Table & "]").Single()(0)
+        Dim Tables = {"CheckDisk", "CheckService", "CheckCPU", "CheckMemory", "CheckEvent", "CheckFileSystem", "CheckCustom"}
+
+        StartService()
+        Try
+            Thread.Sleep(3000) ' the event and file checks start watching
+            Diagnostics.EventLog.WriteEntry("HMApp", "disk failure", EventLogEntryType.Error, 3)
+            File.WriteAllText(Path.Combine(Watched, "app.log"), "x")
+            Eventually(Function() Tables.All(Function(Table) Rows(Table) > 0), 30)
+        Finally
+            StopService()
+        End Try
+        For Each Table In Tables
+            Assert.True(Rows(Table) > 0, "No row in " & Table)
+        Next
+
+        ' SQL Server out of reach: the service starts all the same, with SQL logging off.
+        Using Key = Registry.LocalMachine.OpenSubKey("SOFTWARE\HealthMonitor\Logging\MSSQL", True)
+            Key.SetValue("ServerName", "127.0.0.1,1")
+        End Using
+        File.Delete(Notified)
+        StartService()
+        Try
+            Assert.True(Eventually(Function() EventLogged(Function(Message) Message.StartsWith("Failed to connect to SQL server")), 30))
+            WaitFor("Check Disk Notification at")
+        Finally
+            StopService()
+        End Try
+    End Sub
+
 End Class

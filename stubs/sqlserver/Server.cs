@@ -89,6 +89,7 @@ class Session
     int packetSize = 4096;
     string database = "master", defaultDatabase = "master";
     byte status;
+    bool loggedIn;
 
     public Session(TcpClient client, int spid, string login, string password, Databases databases)
     {
@@ -108,13 +109,17 @@ class Session
             {
                 if ((status & 0x18) != 0) database = defaultDatabase; // connection reset from the client's pool
                 if (type == PreLogin) Send(PreLoginReply());
-                else if (type == Login7 && !LogIn(message)) break;
+                else if (type == Login7) { if (!(loggedIn = LogIn(message))) break; }
+                else if (!loggedIn) break;
                 else if (type == Batch) Send(RunBatch(Encoding.Unicode.GetString(message, HeadersLength(message), message.Length - HeadersLength(message)), null, false));
                 else if (type == Rpc) Send(RunRpc(message));
                 else if (type == Attention) { var tokens = new Tokens(); tokens.Done(DoneAttention, 0, 0xFD); Send(tokens.ToArray()); }
             }
         }
-        catch (IOException) { }
+        catch (Exception e)
+        {
+            if (e is not IOException) Console.Error.WriteLine(e); // a message this stand-in cannot read ends its connection
+        }
         client.Close();
     }
 

@@ -5,8 +5,8 @@ Imports System.Threading
 Public Class HealthMonitor
     Inherits System.ServiceProcess.ServiceBase
 
-    'Threads
-    Dim CheckEventThread As Thread = New Thread(AddressOf SubmitCheckEvent)
+    'Threads (a background thread, so the suspended event check does not keep the stopped service's process alive)
+    Dim CheckEventThread As Thread = New Thread(AddressOf SubmitCheckEvent) With {.IsBackground = True}
 
 #Region " Component Designer generated code "
 

@@ -18,8 +18,10 @@ Public Class ServiceTests
 
     Private Sub StopService()
         Dim Before = LogText().Split({"Stopping HealthMonitor"}, StringSplitOptions.None).Length
-        Process.Start("kill", File.ReadAllText(Lock).Trim()).WaitForExit()
+        Dim Pid = File.ReadAllText(Lock).Trim()
+        Process.Start("kill", Pid).WaitForExit()
         Assert.True(Eventually(Function() LogText().Split({"Stopping HealthMonitor"}, StringSplitOptions.None).Length > Before))
+        Assert.True(Eventually(Function() Not Directory.Exists("/proc/" & Pid)), "The stopped service's process is still running")
     End Sub
 
     ' Default settings with only the disk check on, failing every second, notified by rule 1.

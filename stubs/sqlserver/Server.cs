@@ -60,10 +60,14 @@ class Databases
         using var conn = Open(name, SqliteOpenMode.ReadWriteCreate);
     }
 
+    public void MustExist(string name)
+    {
+        if (!Exists(name)) throw new SqlError(911, 16, $"Database '{name}' does not exist. Make sure that the name is entered correctly.");
+    }
+
     public SqliteConnection Open(string name, SqliteOpenMode mode = SqliteOpenMode.ReadWrite)
     {
-        if (mode == SqliteOpenMode.ReadWrite && !Exists(name))
-            throw new SqlError(911, 16, $"Database '{name}' does not exist. Make sure that the name is entered correctly.");
+        if (mode == SqliteOpenMode.ReadWrite) MustExist(name);
         var conn = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = FileOf(name), Mode = mode }.ToString());
         conn.Open();
         return conn;
@@ -277,7 +281,7 @@ class Session
                 if ((match = Use.Match(statements[i])).Success)
                 {
                     var name = Unquote(match.Groups[1].Value);
-                    if (!databases.Exists(name)) throw new SqlError(911, 16, $"Database '{name}' does not exist. Make sure that the name is entered correctly.");
+                    databases.MustExist(name);
                     tokens.EnvChange(1, name, database);
                     database = name;
                     tokens.Done(more, 0, done);
@@ -427,7 +431,7 @@ class Tokens
     public void ReturnStatus(int value) { writer.Write((byte)0x79); writer.Write(value); }
 
     // A result set: COLMETADATA, then one ROW token a row. Column types follow SQL Server's for
-    // what is stored: int, bigint, float, datetime (the declared type) and nvarchar.
+    // what is stored: int, datetime (the declared type) and nvarchar.
     public void Rows((string Name, string DeclaredType)[] columns, List<object[]> rows)
     {
         var kinds = new char[columns.Length];
@@ -437,17 +441,13 @@ class Tokens
         {
             var values = rows.Select(r => r[i]).Where(v => v is not DBNull).ToList();
             var declared = columns[i].DeclaredType.ToLowerInvariant();
-            kinds[i] = values.Count > 0 && values.All(v => v is long l && l >= int.MinValue && l <= int.MaxValue) && !declared.Contains("bigint") ? 'i'
-                : values.Count > 0 && values.All(v => v is long) ? 'b'
-                : values.Count > 0 && values.All(v => v is double) ? 'f'
+            kinds[i] = values.Count > 0 && values.All(v => v is long) ? 'i'
                 : declared.Contains("datetime") && values.All(v => DateTime.TryParse(v.ToString(), out _)) ? 'd'
                 : values.Any(v => v.ToString().Length > 4000) ? 'm' : 's';
             writer.Write(0); writer.Write((ushort)0x0001);
             switch (kinds[i])
             {
                 case 'i': writer.Write(new byte[] { 0x26, 4 }); break;
-                case 'b': writer.Write(new byte[] { 0x26, 8 }); break;
-                case 'f': writer.Write(new byte[] { 0x6D, 8 }); break;
                 case 'd': writer.Write(new byte[] { 0x6F, 8 }); break;
                 default: writer.Write((byte)0xE7); writer.Write((ushort)(kinds[i] == 'm' ? 0xFFFF : 8000)); writer.Write(Collation); break;
             }
@@ -463,8 +463,6 @@ class Tokens
                 switch (kinds[i])
                 {
                     case 'i': writer.Write((byte)(isNull ? 0 : 4)); if (!isNull) writer.Write((int)(long)value); break;
-                    case 'b': writer.Write((byte)(isNull ? 0 : 8)); if (!isNull) writer.Write((long)value); break;
-                    case 'f': writer.Write((byte)(isNull ? 0 : 8)); if (!isNull) writer.Write((double)value); break;
                     case 'd':
                         writer.Write((byte)(isNull ? 0 : 8));
                         if (isNull) break;

@@ -107,7 +107,7 @@ Public Class ChecksTests
             File.Move(Path.Combine(Watched, "app.log"), Path.Combine(Watched, "old.log"))
             WaitFor("File/Folder: " & Path.Combine(Watched, "old.log"))
             File.Delete(Path.Combine(Watched, "old.log"))
-            Assert.True(Eventually(Function() Notifications().Split({"Object deleted"}, StringSplitOptions.None).Length = 3))
+            Assert.True(Eventually(Function() Notifications().Split({"Object deleted"}, StringSplitOptions.None).Length = 3), Notifications())
             Assert.DoesNotContain("notes.txt", Notifications())
         Finally
             For Each Watcher In FileSystemWatchersArray

@@ -38,7 +38,11 @@ Public MustInherit Class ServiceFixture
 
     ' What the log file channel has written so far.
     Protected Function Notifications() As String
-        Return If(File.Exists(Notified), File.ReadAllText(Notified), "")
+        If Not File.Exists(Notified) Then Return ""
+        ' The checks' threads may be appending to it meanwhile.
+        Using Reader As New StreamReader(New FileStream(Notified, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return Reader.ReadToEnd()
+        End Using
     End Function
 
     ' Whether the Application event log has an entry of HealthMonitor's like this; an entry still

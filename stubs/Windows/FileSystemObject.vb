@@ -6,16 +6,19 @@ Public Class FileSystemObject
     ' IOMode 2 = ForWriting, 8 = ForAppending; Create makes a missing file.
     Public Function OpenTextFile(ByVal FileName As String, ByVal IOMode As Integer, Optional ByVal Create As Boolean = False) As TextStream
         If Not Create AndAlso Not File.Exists(FileName) Then Throw New FileNotFoundException("File not found", FileName)
-        File.AppendAllText(FileName, "")
+        SyncLock TextStream.Writing
+            File.AppendAllText(FileName, "")
+        End SyncLock
         Return New TextStream(FileName, IOMode = 8)
     End Function
 
 End Class
 
 ' Stand-in for the Scripting.TextStream that OpenTextFile returns. What is written goes to the file
-' in one piece on Close, so the checks' threads writing at the same time do not overwrite each other.
+' in one piece on Close, so the checks' threads writing at the same time do not overwrite each other
+' (nor, opening it at the same time, find it in use).
 Public Class TextStream
-    Private Shared ReadOnly Writing As New Object
+    Friend Shared ReadOnly Writing As New Object
     Private ReadOnly FileName As String
     Private ReadOnly Appending As Boolean
     Private ReadOnly Text As New Text.StringBuilder

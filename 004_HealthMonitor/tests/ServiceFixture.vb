@@ -10,6 +10,13 @@ Public MustInherit Class ServiceFixture
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "hm-test-" & Guid.NewGuid().ToString("N"))
     Protected ReadOnly Notified As String
 
+    ' The service's OnStart writes to its log file before any check runs. Mono's CreateObject loads
+    ' and scans every assembly beside the program on each call, and two threads making the first
+    ' call at once can crash Mono 6.8; the tests make that first call here, as the service does.
+    Shared Sub New()
+        CreateObject("Scripting.FileSystemObject")
+    End Sub
+
     Protected Sub New()
         Directory.CreateDirectory(Folder)
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Folder, "eventlog"))

@@ -162,7 +162,13 @@ namespace GsmLink.Tests
 			driver.Start();
 			Process stty = Process.Start(new ProcessStartInfo("stty", "-a -F " + Link) { UseShellExecute = false, RedirectStandardOutput = true });
 			string settings = stty.StandardOutput.ReadToEnd();
+			// The port is opened for exclusive access: a second open fails until the first is closed.
+			ICommDriver second = CommDriverFactory.GetCommDriver("COM1");
+			ApplicationException refused = Assert.Throws<ApplicationException>(() => second.Start());
+			Assert.Equal("Cannot open serial port: COM1", refused.Message);
 			driver.Stop();
+			second.Start();
+			second.Stop();
 			// A pseudo-terminal keeps the speed and stop bits but not parity.
 			Assert.Contains("speed 9600 baud", settings);
 			Assert.Contains("cstopb", settings);

@@ -1,7 +1,9 @@
 /*
  * Stand-in for the Win32 serial port calls of kernel32.dll that GsmLink's SerialCommAPI declares,
  * for Mono on Linux: "COMn" is opened as the tty named by the environment variable GSMLINK_COMn,
- * and the port settings, time-outs and purges go through termios and poll().
+ * and the port settings, time-outs and purges go through termios and poll(). As on Windows a port is
+ * opened for exclusive access: an exclusive lock on the tty, freed by CloseHandle, refuses a second open
+ * in this or another process.
  * Build: gcc -shared -fPIC -o libkernel32.so kernel32.c
  */
 #include <errno.h>
@@ -11,6 +13,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <sys/file.h>
 #include <termios.h>
 #include <time.h>
 #include <unistd.h>
@@ -53,8 +56,9 @@ intptr_t CreateFile(const char *name, uint32_t access, uint32_t share, void *sec
     for (char *c = var; *c; c++) if (*c >= 'a' && *c <= 'z') *c -= 32;
     path = getenv(var);
     if (path == NULL) return -1;
-    int fd = open(path, O_RDWR | O_NOCTTY);
-    if (fd < 0 || fd >= MAX_PORTS) { if (fd >= 0) close(fd); return -1; }
+    int fd = open(path, O_RDWR | O_NOCTTY | O_CLOEXEC);
+    if (fd < 0) return -1;
+    if (fd >= MAX_PORTS || flock(fd, LOCK_EX | LOCK_NB) != 0) { close(fd); return -1; }
     memset(&timeouts[fd], 0, sizeof timeouts[fd]);
     return fd;
 }

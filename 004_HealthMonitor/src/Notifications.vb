@@ -207,11 +207,13 @@ Module Notifications
                 MessageString = "Error"
             End If
 
-            ' A new device is opened on the configured COM port for every message.
+            ' A new device is opened on the configured COM port for every message; it sends at once and
+            ' is stopped, which closes the port for the next message.
             Dim oGsmDev As New GsmLink.GsmDevice("test", CommDriverFactory.GetCommDriver(Parameters.NotificationSMSComPort))
             oGsmDev.Start()
             Dim oSms As New GsmLink.SmsMessage(Parameters.NotificationSMSReceiver, MessageString)
-            oGsmDev.SendMessage(oSms)
+            oGsmDev.SendMessage(oSms, False)
+            oGsmDev.Stop()
 
         Catch ex As Exception
             TextFileLogging(Now & vbCrLf & "Failed to send SMS" & vbCrLf & ex.Message)

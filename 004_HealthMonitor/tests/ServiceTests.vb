@@ -87,8 +87,9 @@ Public Class ServiceTests
             Assert.True(Eventually(Function() File.Exists(Link)))
             Environment.SetEnvironmentVariable("GSMLINK_COM2", Link)
             SaveFailingDiskCheck()
-            ' Opening the modem takes seconds: a longer period keeps one check's SMS from overlapping the next's.
-            Global.Interface.Parameters.DiskCheckTime = 8
+            ' An SMS opens, sends on and closes the port in about ten seconds: a longer period keeps one
+            ' check's SMS from finding the port held by the last one's.
+            Global.Interface.Parameters.DiskCheckTime = 15
             Global.Interface.Parameters.ServiceCheckEnabled = False
             Global.Interface.Parameters.NotificationSMSEnabled = True
             Global.Interface.Parameters.NotificationSMSComPort = "COM2"
@@ -97,13 +98,26 @@ Public Class ServiceTests
 
             StartService()
             Try
-                Assert.True(Eventually(Function() File.Exists(Sent), 40))
+                ' Two checks in a row both reach the modem, and the running service leaves the port free.
+                Assert.True(Eventually(Function() File.Exists(Sent) AndAlso File.ReadAllLines(Sent).Length >= 2, 60))
+                Dim Port = GsmLink.Comm.CommDriverFactory.GetCommDriver("COM2")
+                Assert.True(Eventually(Function()
+                                           Try
+                                               Port.Start()
+                                               Return True
+                                           Catch ex As ApplicationException
+                                               Return False
+                                           End Try
+                                       End Function))
+                Port.Stop()
             Finally
                 StopService()
             End Try
-            Dim Message As New GsmLink.SmsMessage(File.ReadAllLines(Sent)(0))
-            Assert.Equal("+4912345", Message.PhoneNumber)
-            Assert.Equal("Error", Message.Text)
+            For Each Line In File.ReadAllLines(Sent).Take(2)
+                Dim Message As New GsmLink.SmsMessage(Line)
+                Assert.Equal("+4912345", Message.PhoneNumber)
+                Assert.Equal("Error", Message.Text)
+            Next
         Finally
             Modem.Kill()
         End Try

@@ -96,6 +96,7 @@ Partial Public Class SettingsFrm
             Parameters.NotificationNETSENDEnabled = NETSENDNotificationEnabled.Checked
             Parameters.NotificationNETSENDReceiver = TextBox4.Text
             Parameters.NotificationSMSReceiver = SMSNotificationReceiver.Text
+            Parameters.NotificationSMSComPort = SMSNotificationComPort.Text
             Parameters.NotificationSMSEnabled = SMSNotificationEnabled.Checked
             Parameters.NotificationScriptPath = ScriptNotificationPath.Text
             Parameters.NotificationScriptArguments = ScriptNotificationArguments.Text

@@ -176,8 +176,10 @@ Public Class SettingsTests
             Assert.False(Settings.ApplyButton.Enabled)
 
             Settings.CheckMemoryValue.Text = "35"
+            Settings.SMSNotificationComPort.Text = "COM1"
             Settings.OKbutton.PerformClick()
             Assert.Equal("35", Saved("CheckMemory\MemoryThreshold"))
+            Assert.Equal("COM1", Saved("Notification\NotificationSMSComPort"))
             Assert.True(Settings.IsDisposed)
         End Using
     End Sub

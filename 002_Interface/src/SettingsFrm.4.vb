@@ -31,7 +31,8 @@ Partial Public Class SettingsFrm
 
             ' The device field is declared WithEvents, since msgsent handles
             ' device.SendMessageSucceeded. Assigning a new GsmDevice moves that subscription
-            ' to the new instance.
+            ' to the new instance. A device an earlier test left started is stopped first.
+            If device IsNot Nothing Then device.Stop()
             device = New GsmDevice("test", Comm.CommDriverFactory.GetCommDriver(SMSNotificationComPort.Text))
             device.Start()
             If device.IsStarted = True Then
@@ -60,6 +61,7 @@ Partial Public Class SettingsFrm
             Dim TestMessage As String = "Healthmonitor SMS Notification Test Completed Succesful !"
             ' A new device is created for every SMS test. The success message comes from
             ' msgsent through SendMessageSucceeded, not from this method.
+            If device IsNot Nothing Then device.Stop()
             device = New GsmDevice("test", Comm.CommDriverFactory.GetCommDriver(SMSNotificationComPort.Text))
             device.Start()
             Dim message As New SmsMessage(SMSNotificationReceiver.Text, TestMessage)
@@ -491,7 +493,8 @@ Partial Public Class SettingsFrm
 
     Private Sub SettingsFrm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ' This runs after Closing, so the service start type has already been written when
-        ' needed.
+        ' needed. A device a test left started is stopped, freeing its port.
+        If device IsNot Nothing Then device.Stop()
         Main.form1.Dispose()
         Main.form1 = Nothing
     End Sub

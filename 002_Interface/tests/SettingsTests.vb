@@ -288,20 +288,24 @@ Public Class SettingsTests
             Settings.SMSNotificationComPort.Text = "COM3"
             Settings.SMSNotificationReceiver.Text = "+4912345"
 
-            Using Answers As New Dialogs({"OK"}, {"OK"})
+            Using Answers As New Dialogs({"OK"}, {"OK"}, {"OK"})
                 ShowPage(Settings.TestPhone)
                 Settings.TestPhone.PerformClick()
                 Assert.Contains("HealthMonitor Interface: Manufacturer: GsmLink" & vbCrLf & "Model: Modemstand-in" & vbCrLf & "Serial N.: 350000000000001" & vbCrLf, Answers.Seen)
                 Assert.True(Settings.Button3.Enabled)
 
-                Settings.Button3.PerformClick()
-                Until = Date.Now.AddSeconds(30)
-                While Answers.Seen.Count < 2 AndAlso Date.Now < Until
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(50)
-                End While
-                Assert.Contains("Interface: Healthmonitor SMS Notification Test Completed Succesful !", Answers.Seen)
+                ' Pressed twice: the second test opens the port that the first one's device held.
+                For Press = 1 To 2
+                    Settings.Button3.PerformClick()
+                    Until = Date.Now.AddSeconds(30)
+                    While Answers.Seen.Count < Press + 1 AndAlso Date.Now < Until
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(50)
+                    End While
+                    Assert.Equal("Interface: Healthmonitor SMS Notification Test Completed Succesful !", Answers.Seen.Last())
+                Next
             End Using
+            Assert.Equal(2, File.ReadAllLines(Path.Combine(Folder, "sent.txt")).Length)
             Dim Sent As New GsmLink.SmsMessage(File.ReadAllLines(Path.Combine(Folder, "sent.txt"))(0))
             Assert.Equal("+4912345", Sent.PhoneNumber)
             Assert.Equal("Healthmonitor SMS Notification Test Completed Succesful !", Sent.Text)

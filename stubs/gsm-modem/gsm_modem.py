@@ -90,6 +90,7 @@ def answer(command):
         if not os.path.exists(path):
             return "+CMS ERROR: 321"
         os.remove(path)
+        read.discard(int(m.group(1)))
         return "OK"
     return "ERROR"
 

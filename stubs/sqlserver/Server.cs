@@ -56,6 +56,7 @@ class Databases
 
     public void Create(string name)
     {
+        if (name == "") throw new SqlError(1038, 15, "An object or column name is missing or empty.");
         if (Exists(name)) throw new SqlError(1801, 16, $"Database '{name}' already exists. Choose a different database name.");
         using var conn = Open(name, SqliteOpenMode.ReadWriteCreate);
     }

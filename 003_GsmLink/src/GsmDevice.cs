@@ -86,7 +86,7 @@ namespace GsmLink
 		private Thread sendReceiveThread = null;
 		private ManualResetEvent notifySignal = null;
 		private ManualResetEvent sendReceiveSignal = null;
-		private Queue notifyQueue = new Queue();
+		private Queue notifyQueue = Queue.Synchronized(new Queue());
 
 		private SmsMessageCollection inbox = new SmsMessageCollection();
 		private SmsMessageCollection outbox = new SmsMessageCollection();
@@ -374,12 +374,12 @@ namespace GsmLink
 					case MessageStorage.Device:
 					case MessageStorage.Sim:
 					case MessageStorage.Unknown:
-						// The value is stored and sent to the device only while it is connected
-						// and in PDU mode. Otherwise the assignment is silently ignored, and
-						// CheckDeviceStatus re-applies the stored value on connect.
+						// The value is stored, and sent to the device only while it is connected
+						// and in PDU mode. Otherwise CheckDeviceStatus applies the stored value on
+						// connect.
+						this.messageStorage = value;
 						if (this.isConnected && this.supportsPduMode)
 						{
-							this.messageStorage = value;
 							if (!this.SetMessageStorage(this.messageStorage))
 							{
 								// if the device cannot support the message storage specified,
@@ -678,7 +678,7 @@ namespace GsmLink
 					if ((this.syncOptions & SyncOptions.AutoNotify) == SyncOptions.AutoNotify)
 					{
 						// Notify the change in device info
-						SwappedEventArgs e = new SwappedEventArgs(manufacturer, model, serialNumber);
+						SwappedEventArgs e = new SwappedEventArgs(this.manufacturer, this.model, this.serialNumber);
 						if (this.asyncTasksStarted) this.OnSwapped(e); else this.RaiseEvent(this.EVENT_Swapped, e);
 					}
 				}
@@ -1316,8 +1316,11 @@ namespace GsmLink
 						this.sendReceiveSignal.WaitOne(TimeSpan.FromSeconds(1), true);
 					}
 				}
-				catch
+				catch (Exception ex)
 				{
+					// A failing pass waits as a quiet one does, so a device that keeps failing is
+					// not polled without pause.
+					if (!(ex is ThreadAbortException)) this.sendReceiveSignal.WaitOne(TimeSpan.FromSeconds(1), true);
 				}
 			}
 		}
@@ -1411,9 +1414,8 @@ namespace GsmLink
 
 		private void EnqueueEvent(Delegate d, EventArgs e)
 		{
-			// Each entry is a pair of the delegate and its event args. The Queue is not
-			// synchronized, yet it is filled by the device threads and drained by the Notify
-			// thread.
+			// Each entry is a pair of the delegate and its event args. The Queue is synchronized,
+			// since it is filled by the device threads and drained by the Notify thread.
 			this.notifyQueue.Enqueue(new object[2] {d, e});
 			// signal the notify thread that there's an event to notify
 			if (this.notifySignal != null) this.notifySignal.Set();
@@ -1436,9 +1438,9 @@ namespace GsmLink
 					if (this.notifyQueue.Count == 0)
 					{
 						this.notifySignal.Reset();
-						// This waits with no timeout. A Set that lands between the Count check and
-						// the Reset is lost until the next event is queued.
-						this.notifySignal.WaitOne();
+						// This waits with no timeout. The queue is looked at again after the Reset,
+						// so an event queued between the Count check and the Reset is not left waiting.
+						if (this.notifyQueue.Count == 0) this.notifySignal.WaitOne();
 					}
 				}
 				catch

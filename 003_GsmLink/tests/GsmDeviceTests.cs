@@ -52,6 +52,20 @@ namespace GsmLink.Tests
 			device.Stop();
 
 			Assert.Equal(new[] { "connected", "disconnected" }, events);
+
+			// Another modem on the port: Swapped tells the new device's information, and a storage
+			// chosen while stopped is the one applied on connect.
+			using (ModemFixture other = new ModemFixture())
+			{
+				other.Start("--manufacturer Other");
+				SwappedEventArgs swapped = null;
+				device.Swapped += (s, e) => swapped = e;
+				device.MessageStorage = MessageStorage.Sim;
+				device.Start();
+				device.Stop();
+				Assert.Equal("Other", swapped.Manufacturer);
+				Assert.Equal(MessageStorage.Sim, device.MessageStorage);
+			}
 		}
 
 		[Fact]
@@ -157,7 +171,8 @@ namespace GsmLink.Tests
 			Start();
 			string config = Path.Combine(Folder, "GsmLink.config");
 			File.WriteAllText(config, "<configuration><profile name='Modem'><setting name='portName' value='COM1'/>" +
-				"<setting name='baudRate' value='9600'/><setting name='parity' value='Even'/><setting name='stopBits' value='2'/></profile></configuration>");
+				"<setting name='baudRate' value='9600'/><setting name='parity' value='Even'/><setting name='stopBits' value='2'/>" +
+				"<setting name='flowControl' value='XonXoff'/></profile></configuration>");
 			SerialCommDriver driver = new SerialCommDriver(config, "Modem");
 			driver.Start();
 			Process stty = Process.Start(new ProcessStartInfo("stty", "-a -F " + Link) { UseShellExecute = false, RedirectStandardOutput = true });
@@ -173,6 +188,15 @@ namespace GsmLink.Tests
 			Assert.Contains("speed 9600 baud", settings);
 			Assert.Contains("cstopb", settings);
 			Assert.DoesNotContain("-cstopb", settings);
+			Assert.Contains(" ixon", settings);
+
+			// A file that is not a serial port opens but cannot be set up: each try fails there, as
+			// the failed one is closed again.
+			File.WriteAllText(Path.Combine(Folder, "file"), "");
+			Environment.SetEnvironmentVariable("GSMLINK_COM2", Path.Combine(Folder, "file"));
+			ICommDriver file = CommDriverFactory.GetCommDriver("COM2");
+			Assert.StartsWith("Cannot clear", Assert.Throws<ApplicationException>(() => file.Start()).Message);
+			Assert.StartsWith("Cannot clear", Assert.Throws<ApplicationException>(() => file.Start()).Message);
 		}
 	}
 }

@@ -652,7 +652,7 @@ namespace GsmLink.Comm
 			Boolean bRet = this.InternalClear(true, true, true);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot clear previous serial port errors and flush I/O buffers.");
+				throw this.SetupFailed("Cannot clear previous serial port errors and flush I/O buffers.");
 			}
 			
 			// Get current DCB (Device Control Block) - uses Win32 API call.
@@ -660,7 +660,7 @@ namespace GsmLink.Comm
 			bRet = SerialCommAPI.GetCommState(this.handle, out dcb);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot get Device Control Block for serial port.");
+				throw this.SetupFailed("Cannot get Device Control Block for serial port.");
 			}
 
 			// Make BuildCommDCB method parameters from the properties
@@ -682,31 +682,31 @@ namespace GsmLink.Comm
 
 			// Build new DCB from properties
 			// See Win32 documentation for more information...
-			String fmstr3 = "baud={0} parity={1} data={2} stop={3}";
+			String fmstr3 = "baud={0} parity={1} data={2} stop={3}{4}";
 			// With the defaults this gives "baud=19200 parity=N data=8 stop=1"; the data count is
 			// the numeric value of the DataBits enum member.
 			String dcbMap = String.Format(fmstr3,
-				this.baudRate, parityChar, (int)this.dataBits, stopBitString);
+				this.baudRate, parityChar, (int)this.dataBits, stopBitString, FlowControlString(this.flowControl));
 			// BuildCommDCB only changes the fields named in the string, so the rest of the DCB
 			// read by GetCommState is kept.
 			bRet = SerialCommAPI.BuildCommDCB(dcbMap, ref this.dcb);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot build Device Control Block for serial port.");
+				throw this.SetupFailed("Cannot build Device Control Block for serial port.");
 			}
 
 			// update and set new DCB (Device Control Block) to serial port - uses Win32 API call
 			bRet = SerialCommAPI.SetCommState(this.handle, ref this.dcb);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot set Device Control Block for serial port.");
+				throw this.SetupFailed("Cannot set Device Control Block for serial port.");
 			}
 			
 			// get current time-out settings of the serial port - uses Win32 API call
 			bRet = SerialCommAPI.GetCommTimeouts(this.handle, out this.timeouts);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot get COMMTIMEOUTS for the serial port.");
+				throw this.SetupFailed("Cannot get COMMTIMEOUTS for the serial port.");
 			}
 
 			// make the new timeout settings of the serial port
@@ -724,7 +724,7 @@ namespace GsmLink.Comm
 			bRet = SerialCommAPI.SetCommTimeouts(this.handle, ref this.timeouts);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot set timeout values for the serial port.");
+				throw this.SetupFailed("Cannot set timeout values for the serial port.");
 			}
 			
 			// set buffer sizes - uses Win32 API call
@@ -732,11 +732,41 @@ namespace GsmLink.Comm
 				(uint)this.inputBufferSize, (uint)this.outputBufferSize);
 			if (!bRet)
 			{
-				throw new ApplicationException("Cannot set the sizes of the serial port's I/O buffers.");
+				throw this.SetupFailed("Cannot set the sizes of the serial port's I/O buffers.");
 			}
 		
 			// all done
 			this.isOpen = true;
+		}
+
+		/// <summary>
+		/// Closes the handle of a port whose setup failed, so that the port can be opened again,
+		/// and gives the exception to throw.
+		/// </summary>
+		private ApplicationException SetupFailed(String message)
+		{
+			SerialCommAPI.CloseHandle(this.handle);
+			this.handle = SerialCommAPI.INVALID_HANDLE_VALUE;
+			return new ApplicationException(message);
+		}
+
+		/// <summary>
+		/// The handshake settings of a flow control in the mode syntax BuildCommDCB reads; with none
+		/// named, BuildCommDCB turns handshaking off.
+		/// </summary>
+		private static String FlowControlString(FlowControl flowControl)
+		{
+			switch (flowControl)
+			{
+				case FlowControl.XonXoff:
+					return " xon=on";
+				case FlowControl.CtsRts:
+					return " octs=on rts=hs";
+				case FlowControl.DsrDtr:
+					return " odsr=on dtr=hs";
+				default:
+					return "";
+			}
 		}
 
 		/// <summary>

@@ -81,6 +81,8 @@ Module Checks
         Catch exp As Exception
             TextFileLogging(Date.Now() & vbCrLf & "QueryString = " & WmiQueryString & vbCrLf & _
                                                   exp.Message & vbCrLf & exp.ToString() & vbCrLf & "-----------------")
+            ' Disks that could not be checked are not reported healthy.
+            If returnValue = "OK" Then returnValue = "Check Disk Error at " & Date.Now() & vbCrLf & exp.Message
         End Try
         ' If WMI throws partway through, the text gathered so far is still returned.
         Return returnValue
@@ -269,6 +271,8 @@ Module Checks
             Next
         Catch exp As Exception
             TextFileLogging(Date.Now() & vbCrLf & exp.Message & vbCrLf & exp.ToString() & vbCrLf & "-----------------")
+            ' Services that could not be checked are not reported healthy.
+            If returnValue = "OK" Then returnValue = "Check Service Error at " & Date.Now() & vbCrLf & exp.Message
         End Try
         Return returnValue
     End Function
@@ -280,7 +284,7 @@ Module Checks
         Dim Occurrences As Integer
         ' Simple, Medium and Accurate allow 1, 2 or 3 samples. Any other value leaves Occurrences
         ' at 0, which still takes one sample.
-        Select Case CPUCheckType
+        Select Case CPUCheckTypePar
             Case "Simple"
                 Occurrences = 1
             Case "Medium"
@@ -306,7 +310,7 @@ Module Checks
         End If
         If MSSQLEnabled Then
             ' DummyCPUValue holds the load of the last processor read in the last sample.
-            MSSQLLoggingObj.Log_CheckCPU(HostName, DummyCPUValue, CPUCheckType, returnValue)
+            MSSQLLoggingObj.Log_CheckCPU(HostName, DummyCPUValue, CPUCheckTypePar, returnValue)
         End If
         Return StatusString
     End Function
@@ -346,6 +350,7 @@ Module Checks
             Next
         Catch exp As Exception
             TextFileLogging(Date.Now() & vbCrLf & exp.Message & vbCrLf & exp.ToString() & vbCrLf & "-----------------")
+            returnValue = "Check CPU Error at " & Date.Now & vbCrLf & exp.Message
         End Try
         Return returnValue
     End Function
@@ -618,8 +623,10 @@ Module Checks
             myprocess.StartInfo.RedirectStandardOutput = True
             myprocess.Start()
             ' Reading to the end before waiting keeps a full output pipe from stalling the child.
-            ' WaitForExit then waits at most 30 seconds.
-            strResult = myprocess.StandardOutput.ReadToEnd()
+            ' The read waits at most 30 seconds; a program whose output has not ended by then is
+            ' stopped and gives no output. WaitForExit then waits at most 30 seconds.
+            Dim Output = myprocess.StandardOutput.ReadToEndAsync()
+            If Output.Wait(30000) Then strResult = Output.Result Else myprocess.Kill()
             myprocess.WaitForExit(30000)
 
             ' Success requires "OK" somewhere in the output. Empty output is an error.
@@ -634,7 +641,10 @@ Module Checks
 
         Catch exp As Exception
             TextFileLogging(Date.Now() & vbCrLf & exp.Message & vbCrLf & exp.ToString() & vbCrLf & "-----------------")
+            ' A program that cannot be run is a failed check.
+            ReturnValue = "Check " & CustomCheck1Alias & " Error at " & Date.Now() & vbCrLf & exp.Message
         End Try
+        myprocess.Dispose()
 
         Return ReturnValue
     End Function

@@ -5,7 +5,7 @@ Imports System.Threading
 Public Class HealthMonitor
     Inherits System.ServiceProcess.ServiceBase
 
-    'Threads (a background thread, so the suspended event check does not keep the stopped service's process alive)
+    'Threads (a background thread, so the event check does not keep the stopped service's process alive)
     Dim CheckEventThread As Thread = New Thread(AddressOf SubmitCheckEvent) With {.IsBackground = True}
 
 #Region " Component Designer generated code "
@@ -226,8 +226,10 @@ Public Class HealthMonitor
         ' Disabling a timer stops further Elapsed events, but a handler that is already running
         ' may still finish.
         CheckDiskTimer.Enabled = False
-        If EventCheckEnabled Then
-            CheckEventThread.Suspend()
+        ' The event check's thread is ended when it still runs; one that has finished or never
+        ' started is left as it is.
+        If EventCheckEnabled AndAlso CheckEventThread.IsAlive Then
+            CheckEventThread.Abort()
         End If
         CheckServiceTimer.Enabled = False
         CheckCPUTimer.Enabled = False
@@ -437,10 +439,13 @@ Public Class HealthMonitor
                     SubmitCheckDisk()
                 Case 129
                     ' Rather than running the check here, this rearms the timer so the check runs
-                    ' from its Elapsed handler, which then restores the regular interval.
-                    CheckServiceTimer.Stop()
-                    CheckServiceTimer.Interval = 1
-                    CheckServiceTimer.Start()
+                    ' from its Elapsed handler, which then restores the regular interval; a
+                    ' disabled service check stays off.
+                    If ServiceCheckEnabled Then
+                        CheckServiceTimer.Stop()
+                        CheckServiceTimer.Interval = 1
+                        CheckServiceTimer.Start()
+                    End If
                 Case 130
                     SubmitCheckCPU()
                 Case 131

@@ -123,13 +123,13 @@ Module Notifications
             ' Mode 8 appends, and True creates the file if it is missing.
             objFile = objFSO.OpenTextFile(Parameters.NotificationLogFile, 8, True)
 
-            objFile.writeline(Parameters.HostName & " - " & "Priority: " & Priority)
+            objFile.writeline(Parameters.HostName & " - " & Subject & " - " & "Priority: " & Priority)
             objFile.writeline(MessageString)
             objFile.writeline("__________________________________________________________________________")
             objFile.Close()
         Catch ex As Exception
             MessageString = ex.Message & vbCrLf & "-----------------" & vbCrLf & ex.ToString
-            EventLogNotification(MessageString, "high")
+            EventLogNotification(MessageString, "High")
         End Try
 
     End Function
@@ -168,8 +168,8 @@ Module Notifications
             With CDOMessage
                 .Configuration = CDOConf
                 .To = Parameters.NotificationReceiver
-                ' From carries the display name and Sender the address.
-                .From = Parameters.NotificationSenderName
+                ' From carries the display name with the address, and Sender the address.
+                .From = """" & Parameters.NotificationSenderName & """ <" & Parameters.NotificationSender & ">"
                 .Sender = Parameters.NotificationSender
                 .Subject = "HealthMonitor - " & Subject & " on " & Parameters.HostName
                 .HTMLBody = MessageString
@@ -177,7 +177,7 @@ Module Notifications
             End With
         Catch ex As Exception
             TextFileLogging(Now & vbCrLf & "Failed to send mail" & vbCrLf & ex.Message)
-            EventLogNotification("Failed to send mail" & vbCrLf & MessageString, "high")
+            EventLogNotification("Failed to send mail" & vbCrLf & MessageString, "High")
         End Try
 
     End Function
@@ -195,7 +195,7 @@ Module Notifications
 
         Catch ex As Exception
             TextFileLogging(Now & vbCrLf & "Failed to NET SEND message" & vbCrLf & ex.Message)
-            EventLogNotification("Failed to NET SEND message" & vbCrLf & MessageString, "high")
+            EventLogNotification("Failed to NET SEND message" & vbCrLf & MessageString, "High")
         End Try
 
     End Function
@@ -217,7 +217,7 @@ Module Notifications
 
         Catch ex As Exception
             TextFileLogging(Now & vbCrLf & "Failed to send SMS" & vbCrLf & ex.Message)
-            EventLogNotification("Failed to send SMS" & vbCrLf & MessageString, "high")
+            EventLogNotification("Failed to send SMS" & vbCrLf & MessageString, "High")
         End Try
     End Function
 
@@ -264,9 +264,10 @@ Module Notifications
             If Not objProcess.HasExited Then
                 objProcess.Kill()
             End If
+            objProcess.Dispose()
         Catch ex As Exception
             TextFileLogging(Now & vbCrLf & "Failed to notify with script" & vbCrLf & ScriptPath & vbCrLf & ex.Message)
-            EventLogNotification("Failed to notify with script" & vbCrLf & ScriptPath & vbCrLf & MessageString, "high")
+            EventLogNotification("Failed to notify with script" & vbCrLf & ScriptPath & vbCrLf & MessageString, "High")
         End Try
 
     End Function
@@ -284,7 +285,7 @@ Module Notifications
             objFile.Close()
         Catch ex As Exception
             MessageString = ex.Message & vbCrLf & "-----------------" & vbCrLf & ex.ToString
-            EventLogNotification(MessageString, "high")
+            EventLogNotification(MessageString, "High")
         End Try
 
     End Function

@@ -97,6 +97,7 @@ Module Parameters
                 EventFilters(0, FilterCounter) = oKey.GetValue(strValueName)
                 FilterCounter += 1
             Next
+            oKey.Close()
         End If
 
         ServiceCheckTime = objWSH.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceCheckTime")
@@ -108,12 +109,14 @@ Module Parameters
         testvar.EnumValues(-2147483646, "SOFTWARE\HealthMonitor\CheckService\ServiceList", ServiceArrayList)
         FilterCounter = 0
         ' ServiceArray has fixed bounds 0 to 150, so more than 151 service entries overflow it and
-        ' the load fails.
-        For Each strValueName In ServiceArrayList
-            ServiceArray(1, FilterCounter) = strValueName
-            ServiceArray(0, FilterCounter) = objWSH.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceList\" & strValueName)
-            FilterCounter += 1
-        Next
+        ' the load fails. A key without values gives no list, and so no service.
+        If ServiceArrayList IsNot Nothing Then
+            For Each strValueName In ServiceArrayList
+                ServiceArray(1, FilterCounter) = strValueName
+                ServiceArray(0, FilterCounter) = objWSH.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceList\" & strValueName)
+                FilterCounter += 1
+            Next
+        End If
         ' This holds the last used index, not the count: 3 services give 2, and none gives -1.
         NumOfService = FilterCounter - 1
 
@@ -151,6 +154,7 @@ Module Parameters
                 FoldersArray(FilterCounter) = oKey.GetValue(strValueName)
                 FilterCounter += 1
             Next
+            oKey.Close()
 
         End If
 
@@ -165,6 +169,7 @@ Module Parameters
                 FilePatternsArray(FilterCounter) = oKey.GetValue(strValueName)
                 FilterCounter += 1
             Next
+            oKey.Close()
 
         End If
 

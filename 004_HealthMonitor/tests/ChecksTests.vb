@@ -82,6 +82,14 @@ Public Class ChecksTests
         Dim Result = checkCustom1("/bin/echo", "disk missing")
         Assert.StartsWith("Check Backup Error at", Result)
         Assert.Contains("Output = disk missing", Result)
+
+        ' A program that never ends is a failed check after 30 seconds.
+        Dim Script = Path.Combine(Folder, "hangs.sh")
+        File.WriteAllText(Script, "#!/bin/sh" & vbLf & "exec sleep 600" & vbLf)
+        Process.Start("chmod", "+x " & Script).WaitForExit()
+        Dim Started = Date.Now
+        Assert.StartsWith("Check Backup Error at", checkCustom1(Script, ""))
+        Assert.True((Date.Now - Started).TotalSeconds < 40)
     End Sub
 
     <Fact>

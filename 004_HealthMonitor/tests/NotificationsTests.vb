@@ -69,6 +69,7 @@ Public Class NotificationsTests
                 SendNotification("Check Disk", "Disk C: full", "High")
                 Assert.True(Eventually(Function() Received.ToString().Contains("Disk C: full")))
                 Assert.Contains("Subject: HealthMonitor - Check Disk on " & Environment.MachineName, Received.ToString())
+                Assert.Contains("From: ""HealthMonitor"" <monitor@example.org>", Received.ToString())
             Finally
                 If Not Smtp.HasExited Then Smtp.Kill()
             End Try
@@ -113,6 +114,36 @@ Public Class NotificationsTests
         Diagnostics.EventLog.WriteEntry("HMApp", "low memory", EventLogEntryType.Warning, 6)
         WaitFor("Message:         low memory")
         Assert.DoesNotContain("noise", Notifications())
+    End Sub
+
+    <Fact>
+    Public Sub StartReadsAnEmptyServiceListAndStopEndsTheEventCheckAndTheTimers()
+        ' No service in the list: the key is there without values, and the settings still load.
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\HealthMonitor", False)
+        Global.Interface.Parameters.loadDefaultParameters()
+        Global.Interface.Parameters.NumOfService = -1
+        Assert.True(Global.Interface.Parameters.writeParameters())
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\HealthMonitor\CheckService\ServiceList").Close()
+        Assert.True(Parameters.readParameters())
+        Assert.Equal(-1, Parameters.NumOfService)
+
+        Parameters.EventCheckEnabled = True
+        Parameters.MSSQLEnabled = False
+        Dim OnStop = GetType(HealthMonitor).GetMethod("OnStop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' The event check never started: the timers are stopped all the same.
+        Using Service As New HealthMonitor
+            Service.CheckCPUTimer.Enabled = True
+            OnStop.Invoke(Service, Nothing)
+            Assert.False(Service.CheckCPUTimer.Enabled)
+        End Using
+        ' The event check waiting for entries: it ends.
+        Using Service As New HealthMonitor
+            Dim EventThread = CType(GetType(HealthMonitor).GetField("CheckEventThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service), Thread)
+            EventThread.Start()
+            Thread.Sleep(1000)
+            OnStop.Invoke(Service, Nothing)
+            Assert.True(EventThread.Join(5000))
+        End Using
     End Sub
 
 End Class

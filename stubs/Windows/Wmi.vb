@@ -179,7 +179,9 @@ Public Class StdRegProv
     Public Function EnumValues(ByVal hDefKey As Object, ByVal sSubKeyName As String, ByRef sNames As Object) As Integer
         Using key As RegistryKey = HiveKey(hDefKey).OpenSubKey(sSubKeyName)
             If key Is Nothing Then sNames = Nothing : Return 2
+            ' As WMI does, a key without values gives no list (Null), not an empty one.
             sNames = key.GetValueNames()
+            If sNames.Length = 0 Then sNames = Nothing
             Return 0
         End Using
     End Function

@@ -404,6 +404,7 @@ Public Class MSSQLLogging
                 If MsgBox("Database doesn't exist, do you want to create it now ?", vbYesNo, "Healthmonitor") = vbYes Then
                     CreateDB(SQLConn, Priv_Database)
                     CreateTableSchema(SQLConn, Priv_Database)
+                    SQLConn.Close()
                     ' "OK" is returned even if creation failed, because CreateDB and
                     ' CreateTableSchema report their errors only by message box and LastLog.
                     TestConnection = "OK"

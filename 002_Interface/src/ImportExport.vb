@@ -611,6 +611,8 @@ Public Class ImportExport
             ' The dialog closes only after a successful write; on an exception it stays open.
             Me.Close()
         Catch ex As Exception
+            ' The file is closed, so it is not left locked.
+            If xmlWriter IsNot Nothing Then xmlWriter.Close()
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Healthmonitor")
         End Try
 

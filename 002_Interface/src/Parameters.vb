@@ -216,6 +216,7 @@ Module Parameters
                 EventFilters(0, k) = reg.GetValue(ServiceBuffer)
                 k = k + 1
             Next
+            reg.Close()
         End If
 
         'Read CheckService Parameters
@@ -235,14 +236,17 @@ Module Parameters
         ' the value data is its flag.
         oReg.EnumValues(HKEY_LOCAL_MACHINE, strKeyPath, AllServices)
         k = 0
-        For Each name In AllServices
-            sName = name
-            ServiceArray(1, k) = (sName)
-            ' ServiceArray is not cleared first. Entries past the new NumOfService can still hold
-            ' old data but are never read.
-            ServiceArray(0, k) = RegReadShell.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceList\" & name)
-            k = k + 1
-        Next
+        ' A key without values gives no list, and so no service.
+        If AllServices IsNot Nothing Then
+            For Each name In AllServices
+                sName = name
+                ServiceArray(1, k) = (sName)
+                ' ServiceArray is not cleared first. Entries past the new NumOfService can still hold
+                ' old data but are never read.
+                ServiceArray(0, k) = RegReadShell.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceList\" & name)
+                k = k + 1
+            Next
+        End If
         ' NumOfService holds the index of the last entry, not the count. Two services give 1, and
         ' an empty list gives -1, so loops that run from 0 to NumOfService do nothing.
         NumOfService = k - 1
@@ -282,6 +286,7 @@ Module Parameters
                 FoldersArray(k) = reg.GetValue(name)
                 k = k + 1
             Next
+            reg.Close()
         End If
 
         filesNumber = CountSubKey("SOFTWARE\HealthMonitor\CheckFiles\FilePatternList")
@@ -294,6 +299,7 @@ Module Parameters
                 FilePatternsArray(k) = reg.GetValue(name)
                 k = k + 1
             Next
+            reg.Close()
         End If
 
         'Read CheckCustom1 Parameters
@@ -458,6 +464,10 @@ ReadParametersError:
         success = success And WriteStringValue("HKLM\SOFTWARE\HealthMonitor\CheckMemory\MemoryCheckStatus", MemoryCheckStatus)
 
         'Write CheckFiles Parameters
+        ' Old folders and patterns are removed first, as the event filters are, so one removed in
+        ' memory is not read back on the next load.
+        If ExistKey("SOFTWARE\HealthMonitor\CheckFiles\FolderList") Then success = success And deleteValues("SOFTWARE\HealthMonitor\CheckFiles\FolderList")
+        If ExistKey("SOFTWARE\HealthMonitor\CheckFiles\FilePatternList") Then success = success And deleteValues("SOFTWARE\HealthMonitor\CheckFiles\FilePatternList")
         folderListLenght = FoldersArray.Length
         If folderListLenght > 0 Then ' only if the array has elements
             For i = 0 To folderListLenght - 1
@@ -507,9 +517,9 @@ ReadParametersError:
             deleteValue("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\HealthMonitor")
         End If
 
-        ' The settings in memory are now stored in the registry, so they no longer count as
-        ' unsaved defaults.
-        LoadedDefaultParameters = False
+        ' Once every write succeeded, the settings in memory are stored in the registry, so they no
+        ' longer count as unsaved defaults.
+        If success Then LoadedDefaultParameters = False
 
         ' A failed write falls through into the error block below, which logs the message and
         ' returns False.
@@ -520,6 +530,7 @@ ReadParametersError:
 
 ' Also reached when any statement above raises, through On Error.
 WriteParametersError:
+        success = False
         MessageString = "Errors writing parameters on registry"
         ' Logged under the source "HealthMonitor" with event ID 1111.
         EventLog.WriteEntry("HealthMonitor", MessageString, EventLogEntryType.Error, 1111)

@@ -499,8 +499,7 @@ Partial Public Class SettingsFrm
                     node = New TreeNode()
                     node.Text = d.Name
                     ' skips hidden folders
-                    If d.Attributes <> (FileAttributes.System Or FileAttributes.Hidden _
-                    Or FileAttributes.Directory) Then
+                    If (d.Attributes And FileAttributes.Hidden) = 0 Then
                         parent.Nodes.Add(node)
                         CheckNode(node)
                         AddFolderNode(d, node, level - 1)
@@ -686,9 +685,9 @@ Partial Public Class SettingsFrm
             With oMsg
                 .Configuration = oConf
                 .To = TxtTo.Text
-                ' The display name from TxtFromName goes to From and the address from TxtFrom goes
-                ' to Sender.
-                .From = TxtFromName.Text
+                ' The display name from TxtFromName goes to From with the address from TxtFrom, which
+                ' also goes to Sender.
+                .From = """" & TxtFromName.Text & """ <" & TxtFrom.Text & ">"
                 .Sender = TxtFrom.Text
                 .Subject = "Healthmonitor - Notification"
                 .HTMLBody = strBody

@@ -141,7 +141,7 @@ Partial Public Class SettingsFrm
         Try
             ValidateCheckDisk = True
             'Check Percentage Value
-            If CInt(CheckDiskValue.Text) > 100 AndAlso Parameters.DiskCheckType = "Percentage" AndAlso CheckDiskEnabled.Checked = True Then
+            If CInt(CheckDiskValue.Text) > 100 AndAlso RadioButton1.Checked = True AndAlso CheckDiskEnabled.Checked = True Then
                 MsgBox("The Check Disk value is incorrect !", MsgBoxStyle.Exclamation, "HealthMonitor Interface")
                 CheckDiskValue.Focus()
                 ValidateCheckDisk = False
@@ -254,6 +254,7 @@ Partial Public Class SettingsFrm
             If CInt(CheckCPUValue.Text) > 100 Or CInt(CheckCPUValue.Text) < 0 Then
                 MsgBox("The Check CPU value is incorrect !", MsgBoxStyle.Exclamation, "Healthmonitor Interface")
                 CheckCPUValue.Focus()
+                ValidateCheckCPU = False
             End If
             'Check Check Time
             If CInt(CheckCPUTime.Text) < 60 AndAlso CheckCPUEnabled.Checked = True Then
@@ -408,9 +409,14 @@ Partial Public Class SettingsFrm
                     If MsgBox("In order to apply these settings," & vbCrLf & "HealthMonitor Service must be restarted" & vbCrLf & "Do you want to do it now ?", MsgBoxStyle.YesNo, "Healthmonitor") = MsgBoxResult.Yes Then
                         ' ServiceController caches Status, so Refresh is needed before each read.
                         Main.myController.Refresh()
+                        ' A service still starting, pausing or continuing is waited for, then a
+                        ' running or paused one is stopped.
+                        Do While Main.myController.Status.ToString().EndsWith("Pending") AndAlso Main.myController.Status.ToString() <> "StopPending"
+                            Main.myController.Refresh()
+                        Loop
                         ' Status is compared through the enum name, so the text must match
                         ' ServiceControllerStatus member names exactly.
-                        If Main.myController.Status.ToString() = "Running" Then Main.myController.Stop()
+                        If Main.myController.Status.ToString() = "Running" Or Main.myController.Status.ToString() = "Paused" Then Main.myController.Stop()
                         ' Stop returns before the service has stopped. Start is only valid on a
                         ' stopped service, so the loop polls until Status reads Stopped.
                         Do While Main.myController.Status.ToString <> "Stopped"

@@ -79,6 +79,11 @@ Public Class SettingsTests
         Assert.True(Parameters.writeParameters())
         Assert.False(Parameters.LoadedDefaultParameters)
         Assert.True(Parameters.CheckRunOnStartup())
+        ' A file pattern removed and saved is not read back.
+        Parameters.FilePatternsArray = {"*.log", "*.tmp"}
+        Assert.True(Parameters.writeParameters())
+        Parameters.FilePatternsArray = {"*.log"}
+        Assert.True(Parameters.writeParameters())
 
         Parameters.DiskThreshold = 0
         Parameters.EventFiltersNumber = 0
@@ -86,6 +91,7 @@ Public Class SettingsTests
         Assert.Equal(10, Parameters.DiskThreshold)
         Assert.Equal(13, Parameters.EventFiltersNumber)
         Assert.Contains("Perflib", Enumerable.Range(0, 13).Select(Function(i) Parameters.EventFilters(0, i)))
+        Assert.Equal({"*.log"}, Parameters.FilePatternsArray)
         Assert.Equal("1", Saved("CheckService\ServiceList\HM Test Service"))
     End Sub
 
@@ -158,10 +164,11 @@ Public Class SettingsTests
     <Fact>
     Public Sub ApplyAndOkSaveValidSettingsAndRefuseWrongOnes()
         Parameters.loadDefaultParameters()
+        Parameters.DiskCheckType = "Value"
         Parameters.writeParameters()
         Dim Settings = OpenSettings()
 
-        Using Answers As New Dialogs({"OK"}, {"No"})
+        Using Answers As New Dialogs({"OK"}, {"OK"}, {"OK"}, {"No"})
             Settings.CheckDiskTime.Text = "30"
             Settings.ApplyButton.PerformClick()
             Assert.Contains("HealthMonitor Interface: The Check Time value can't be < 60 sec !", Answers.Seen)
@@ -175,10 +182,24 @@ Public Class SettingsTests
             Assert.False(Parameters.CheckRunOnStartup())
             Assert.False(Settings.ApplyButton.Enabled)
 
+            ' A CPU threshold over 100, and a disk threshold over 100 once percentage is chosen, are refused.
+            Settings.CheckCPUValue.Text = "150"
+            Settings.ApplyButton.PerformClick()
+            Assert.Contains("Healthmonitor Interface: The Check CPU value is incorrect !", Answers.Seen)
+            Settings.CheckCPUValue.Text = "80"
+            Settings.RadioButton1.Checked = True
+            Settings.CheckDiskValue.Text = "150"
+            Settings.ApplyButton.PerformClick()
+            Assert.Contains("HealthMonitor Interface: The Check Disk value is incorrect !", Answers.Seen)
+            Assert.Equal("Value", Saved("CheckDisk\DiskCheckType"))
+            Settings.CheckDiskValue.Text = "20"
+
             Settings.CheckMemoryValue.Text = "35"
             Settings.SMSNotificationComPort.Text = "COM1"
             Settings.OKbutton.PerformClick()
             Assert.Equal("35", Saved("CheckMemory\MemoryThreshold"))
+            Assert.Equal("80", Saved("CheckCPU\CPUThreshold"))
+            Assert.Equal("Percentage", Saved("CheckDisk\DiskCheckType"))
             Assert.Equal("COM1", Saved("Notification\NotificationSMSComPort"))
             Assert.True(Settings.IsDisposed)
         End Using
@@ -234,6 +255,7 @@ Public Class SettingsTests
         Settings.TxtSMTPServer.Text = "127.0.0.1"
         Settings.TxtTo.Text = "admin@example.org"
         Settings.TxtFrom.Text = "monitor@example.org"
+        Settings.TxtFromName.Text = "HealthMonitor"
         Settings.TextBox4.Text = "ADMIN-PC"
         Dim Script = Path.Combine(Folder, "notify.sh")
         File.WriteAllText(Script, "#!/bin/sh" & vbLf & "echo ""$1"" > " & Path.Combine(Folder, "script.out") & vbLf)
@@ -254,7 +276,9 @@ Public Class SettingsTests
             Finally
                 If Not Smtp.HasExited Then Smtp.Kill()
             End Try
-            Assert.Contains("Subject: Healthmonitor - Notification", Smtp.StandardOutput.ReadToEnd())
+            Dim Received = Smtp.StandardOutput.ReadToEnd()
+            Assert.Contains("Subject: Healthmonitor - Notification", Received)
+            Assert.Contains("From: ""HealthMonitor"" <monitor@example.org>", Received)
         End Using
 
         ShowPage(Settings.Button2)

@@ -45,9 +45,8 @@ Public Class CdoMessage
                 client.Credentials = New Net.NetworkCredential(CStr(fields.Setting("sendusername")), CStr(fields.Setting("sendpassword")))
             End If
             Dim message As New MailMessage
-            Dim address As MailAddress = Nothing
-            If From IsNot Nothing AndAlso From.Contains("@") Then address = New MailAddress(From) Else address = New MailAddress(Sender, From)
-            message.From = address
+            ' From is the header as given ("Name" <address> or an address); without it, Sender.
+            message.From = New MailAddress(If(String.IsNullOrEmpty(From), Sender, From))
             If Sender IsNot Nothing Then message.Sender = New MailAddress(Sender)
             message.To.Add([To])
             message.Subject = Subject

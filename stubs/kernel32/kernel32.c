@@ -113,39 +113,30 @@ int WriteFile(intptr_t h, const uint8_t *buffer, uint32_t count, uint32_t *writt
     return 1;
 }
 
-/* DCB.Flags bits: fOutxCtsFlow, fOutxDsrFlow, fDtrControl (2 bits), fDsrSensitivity, fOutX, fInX,
- * fRtsControl (2 bits). */
+/* DCB.Flags bits: fOutxCtsFlow, fOutxDsrFlow, fDtrControl (2 bits), fOutX, fInX, fRtsControl (2 bits). */
 #define F_OUTX_CTS 0x4
 #define F_OUTX_DSR 0x8
 #define F_DTR_MASK 0x30
-#define F_DSR_SENSITIVITY 0x40
 #define F_OUTX 0x100
 #define F_INX 0x200
 #define F_RTS_MASK 0x3000
-#define HANDSHAKE_FLAGS (F_OUTX_CTS | F_OUTX_DSR | F_DTR_MASK | F_DSR_SENSITIVITY | F_OUTX | F_INX | F_RTS_MASK)
 
 /* "baud=19200 parity=N data=8 stop=1", in the mode syntax: only the fields named are changed, but
- * handshaking is off unless xon, octs, odsr, idsr, dtr=hs or rts=hs name it. */
+ * handshaking is off unless xon=on, octs=on, odsr=on, rts=hs or dtr=hs name it. */
 int BuildCommDCB(const char *def, DCB *dcb)
 {
     char key[16], value[16];
     const char *s = def;
     int used;
-    dcb->Flags = (dcb->Flags & ~HANDSHAKE_FLAGS) | 0x10 | 0x1000; /* DTR and RTS on */
+    dcb->Flags = (dcb->Flags & ~(F_OUTX_CTS | F_OUTX_DSR | F_DTR_MASK | F_OUTX | F_INX | F_RTS_MASK)) | 0x10 | 0x1000; /* DTR and RTS on */
     while (sscanf(s, " %15[^=]=%15s%n", key, value, &used) == 2) {
         s += used;
-        int on = strcmp(value, "on") == 0;
         if (strcmp(key, "baud") == 0) dcb->BaudRate = atoi(value);
-        else if (strcmp(key, "xon") == 0) dcb->Flags = on ? dcb->Flags | F_OUTX | F_INX : dcb->Flags & ~(F_OUTX | F_INX);
-        else if (strcmp(key, "octs") == 0) dcb->Flags = on ? dcb->Flags | F_OUTX_CTS : dcb->Flags & ~F_OUTX_CTS;
-        else if (strcmp(key, "odsr") == 0) dcb->Flags = on ? dcb->Flags | F_OUTX_DSR : dcb->Flags & ~F_OUTX_DSR;
-        else if (strcmp(key, "idsr") == 0) dcb->Flags = on ? dcb->Flags | F_DSR_SENSITIVITY : dcb->Flags & ~F_DSR_SENSITIVITY;
-        else if (strcmp(key, "rts") == 0 || strcmp(key, "dtr") == 0) {
-            int shift = key[0] == 'r' ? 12 : 4;
-            int mode = strcmp(value, "hs") == 0 ? 2 : strcmp(value, "tg") == 0 && shift == 12 ? 3 : on ? 1 : strcmp(value, "off") == 0 ? 0 : -1;
-            if (mode < 0) return 0;
-            dcb->Flags = (dcb->Flags & ~(3 << shift)) | (mode << shift);
-        }
+        else if (strcmp(key, "xon") == 0 && strcmp(value, "on") == 0) dcb->Flags |= F_OUTX | F_INX;
+        else if (strcmp(key, "octs") == 0 && strcmp(value, "on") == 0) dcb->Flags |= F_OUTX_CTS;
+        else if (strcmp(key, "odsr") == 0 && strcmp(value, "on") == 0) dcb->Flags |= F_OUTX_DSR;
+        else if (strcmp(key, "rts") == 0 && strcmp(value, "hs") == 0) dcb->Flags = (dcb->Flags & ~F_RTS_MASK) | 0x2000;
+        else if (strcmp(key, "dtr") == 0 && strcmp(value, "hs") == 0) dcb->Flags = (dcb->Flags & ~F_DTR_MASK) | 0x20;
         else if (strcmp(key, "data") == 0) dcb->ByteSize = (uint8_t)atoi(value);
         else if (strcmp(key, "parity") == 0) {
             const char *p = strchr("NOEMS", value[0] & ~32);
@@ -178,9 +169,6 @@ int GetCommState(intptr_t h, DCB *dcb)
     }
     dcb->Parity = !(tio.c_cflag & PARENB) ? 0 : (tio.c_cflag & PARODD) ? 1 : 2;
     dcb->StopBits = (tio.c_cflag & CSTOPB) ? 2 : 0;
-    if (tio.c_iflag & IXON) dcb->Flags |= F_OUTX;
-    if (tio.c_iflag & IXOFF) dcb->Flags |= F_INX;
-    if (tio.c_cflag & CRTSCTS) dcb->Flags |= F_OUTX_CTS | 0x2000;
     return 1;
 }
 

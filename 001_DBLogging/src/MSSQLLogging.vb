@@ -23,17 +23,16 @@ Public Class MSSQLLogging
     Private Priv_Password As String = ""
 
     'SQL Objects
-    Private SQLConn1 As New SqlConnection
     ''' <summary>
-    ''' SQLConn1 above serves Log_CheckCPU and this one serves Log_CheckDisk. The rest follow in
-    ''' order: 3 Event, 4 Memory, 5 Service, 6 FileSystem, 7 Custom.
+    ''' One connection per Log_ method, named after its table.
     ''' </summary>
-    Private SQLConn2 As New SqlConnection
-    Private SQLConn3 As New SqlConnection
-    Private SQLConn4 As New SqlConnection
-    Private SQLConn5 As New SqlConnection
-    Private SQLConn6 As New SqlConnection
-    Private SQLConn7 As New SqlConnection
+    Private SQLConnCPU As New SqlConnection
+    Private SQLConnDisk As New SqlConnection
+    Private SQLConnEvent As New SqlConnection
+    Private SQLConnMemory As New SqlConnection
+    Private SQLConnService As New SqlConnection
+    Private SQLConnFileSystem As New SqlConnection
+    Private SQLConnCustom As New SqlConnection
 
     'Last Error
     Private LastLog As String = ""
@@ -156,8 +155,7 @@ Public Class MSSQLLogging
             SQLCmd.Connection = SQLConn
             SQLCmd.CommandText = Sql
 
-            If SQLCmd.ExecuteNonQuery <> 1 Then
-            End If
+            SQLCmd.ExecuteNonQuery()
 
             ' The connection is closed only on success. CheckIfDBNeedUpdate and UpdateSchema
             ' reopen it when they find it closed.
@@ -359,9 +357,9 @@ Public Class MSSQLLogging
     'Public ConnStatus ReadOnly Property
     Public ReadOnly Property ConnStatus() As String
         Get
-            ' Reflects SQLConn1 only, the connection used by Log_CheckCPU. The other six
+            ' Reflects SQLConnCPU only, the connection used by Log_CheckCPU. The other six
             ' connections can be in a different state.
-            ConnStatus = SQLConn1.State.ToString()
+            ConnStatus = SQLConnCPU.State.ToString()
         End Get
     End Property
 
@@ -380,9 +378,6 @@ Public Class MSSQLLogging
 
         Dim SQLConn As New SqlConnection
 
-        'tmp vars
-        Dim ConnString As String
-
         Try
 
             ' Only server name and login are required here, so Password may be empty. The database
@@ -393,8 +388,7 @@ Public Class MSSQLLogging
             End If
 
             'Conn string
-            ConnString = BuildConnString()
-            SQLConn.ConnectionString = ConnString
+            SQLConn.ConnectionString = BuildConnString()
 
             'Open Connection
             SQLConn.Open()
@@ -439,7 +433,7 @@ Public Class MSSQLLogging
 
         Dim ConnString As String
 
-        ' Calling StartConn again while SQLConn1 is open fails at the first ConnectionString
+        ' Calling StartConn again while SQLConnCPU is open fails at the first ConnectionString
         ' assignment, because the string cannot change on an open connection. That error is
         ' logged, and nothing else changes.
         Try
@@ -448,22 +442,22 @@ Public Class MSSQLLogging
             ConnString = BuildConnString()
 
             'Set and open the connections
-            SQLConn1.ConnectionString = ConnString
+            SQLConnCPU.ConnectionString = ConnString
             ' A failure on one Open skips all the later ones. Each Log_ method opens its own
             ' connection on first use, so connections left closed here are opened later.
-            SQLConn1.Open()
-            SQLConn2.ConnectionString = ConnString
-            SQLConn2.Open()
-            SQLConn3.ConnectionString = ConnString
-            SQLConn3.Open()
-            SQLConn4.ConnectionString = ConnString
-            SQLConn4.Open()
-            SQLConn5.ConnectionString = ConnString
-            SQLConn5.Open()
-            SQLConn6.ConnectionString = ConnString
-            SQLConn6.Open()
-            SQLConn7.ConnectionString = ConnString
-            SQLConn7.Open()
+            SQLConnCPU.Open()
+            SQLConnDisk.ConnectionString = ConnString
+            SQLConnDisk.Open()
+            SQLConnEvent.ConnectionString = ConnString
+            SQLConnEvent.Open()
+            SQLConnMemory.ConnectionString = ConnString
+            SQLConnMemory.Open()
+            SQLConnService.ConnectionString = ConnString
+            SQLConnService.Open()
+            SQLConnFileSystem.ConnectionString = ConnString
+            SQLConnFileSystem.Open()
+            SQLConnCustom.ConnectionString = ConnString
+            SQLConnCustom.Open()
 
         Catch ex As Exception
             Call TextFileLogging(Now & vbCrLf & ex.Message & vbCrLf & ex.ToString & vbCrLf & "-----------------")
@@ -476,13 +470,13 @@ Public Class MSSQLLogging
         Try
             ' Close on an already closed SqlConnection does nothing, so StopConn can be repeated.
             ' An exception on one Close leaves the later connections open.
-            SQLConn1.Close()
-            SQLConn2.Close()
-            SQLConn3.Close()
-            SQLConn4.Close()
-            SQLConn5.Close()
-            SQLConn6.Close()
-            SQLConn7.Close()
+            SQLConnCPU.Close()
+            SQLConnDisk.Close()
+            SQLConnEvent.Close()
+            SQLConnMemory.Close()
+            SQLConnService.Close()
+            SQLConnFileSystem.Close()
+            SQLConnCustom.Close()
         Catch ex As Exception
             Call TextFileLogging(Now & vbCrLf & ex.Message & vbCrLf & ex.ToString & vbCrLf & "-----------------")
             LastLog = ex.ToString
@@ -526,10 +520,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn1.State <> ConnectionState.Open Then SQLConn1.Open()
+            If SQLConnCPU.State <> ConnectionState.Open Then SQLConnCPU.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn1
+            SQLCmd.Connection = SQLConnCPU
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -577,10 +571,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn2.State <> ConnectionState.Open Then SQLConn2.Open()
+            If SQLConnDisk.State <> ConnectionState.Open Then SQLConnDisk.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn2
+            SQLCmd.Connection = SQLConnDisk
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -645,10 +639,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@WMIMessage", If(WMIMessage, ""))
 
             'Open the SQL Connection
-            If SQLConn3.State <> ConnectionState.Open Then SQLConn3.Open()
+            If SQLConnEvent.State <> ConnectionState.Open Then SQLConnEvent.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn3
+            SQLCmd.Connection = SQLConnEvent
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -690,10 +684,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn4.State <> ConnectionState.Open Then SQLConn4.Open()
+            If SQLConnMemory.State <> ConnectionState.Open Then SQLConnMemory.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn4
+            SQLCmd.Connection = SQLConnMemory
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -736,10 +730,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn5.State <> ConnectionState.Open Then SQLConn5.Open()
+            If SQLConnService.State <> ConnectionState.Open Then SQLConnService.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn5
+            SQLCmd.Connection = SQLConnService
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -781,10 +775,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn6.State <> ConnectionState.Open Then SQLConn6.Open()
+            If SQLConnFileSystem.State <> ConnectionState.Open Then SQLConnFileSystem.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn6
+            SQLCmd.Connection = SQLConnFileSystem
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 
@@ -827,10 +821,10 @@ Public Class MSSQLLogging
             SQLCmd.Parameters.AddWithValue("@CheckResult", CheckResult)
 
             'Open the SQL Connection
-            If SQLConn7.State <> ConnectionState.Open Then SQLConn7.Open()
+            If SQLConnCustom.State <> ConnectionState.Open Then SQLConnCustom.Open()
 
             'Exec SQL Query
-            SQLCmd.Connection = SQLConn7
+            SQLCmd.Connection = SQLConnCustom
             SQLCmd.CommandText = Query
             SQLCmd.ExecuteNonQuery()
 

@@ -391,10 +391,10 @@ Public Class ImportExport
             MsgBox("Import complete, please save the settings using Apply button", MsgBoxStyle.Information, "Healthmonitor")
             ' The import only changes Parameters in memory. A new settings window is opened with
             ' Apply enabled so the user can save them.
-            Main.form1 = New SettingsFrm
-            Main.form1.Show()
-            Main.form1.ApplyButton.Enabled = True
-            Main.form3.Close()
+            Main.SettingsForm = New SettingsFrm
+            Main.SettingsForm.Show()
+            Main.SettingsForm.ApplyButton.Enabled = True
+            Main.ImportExportForm.Close()
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Healthmonitor")
             TextFileLogging(ex.Message & vbNewLine & ex.Source & vbNewLine & ex.ToString)

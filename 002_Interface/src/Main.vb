@@ -4,8 +4,8 @@
 ''' </summary>
 Module Main
 
-    Public form1 As SettingsFrm
-    Public form3 As ImportExport
+    Public SettingsForm As SettingsFrm
+    Public ImportExportForm As ImportExport
     Public myController As New ServiceProcess.ServiceController("HealthMonitor")
     Private TrayIcon As NotifyIcon
 
@@ -27,15 +27,15 @@ Module Main
     End Sub
 
     Public Sub ShowSettings(ByVal sender As Object, ByVal e As EventArgs)
-        If form1 Is Nothing OrElse form1.IsDisposed Then form1 = New SettingsFrm
-        form1.Show()
-        form1.Activate()
+        If SettingsForm Is Nothing OrElse SettingsForm.IsDisposed Then SettingsForm = New SettingsFrm
+        SettingsForm.Show()
+        SettingsForm.Activate()
     End Sub
 
     Public Sub ShowImportExport(ByVal sender As Object, ByVal e As EventArgs)
-        If form3 Is Nothing OrElse form3.IsDisposed Then form3 = New ImportExport
-        form3.Show()
-        form3.Activate()
+        If ImportExportForm Is Nothing OrElse ImportExportForm.IsDisposed Then ImportExportForm = New ImportExport
+        ImportExportForm.Show()
+        ImportExportForm.Activate()
     End Sub
 
     Private Sub ExitProgram(ByVal sender As Object, ByVal e As EventArgs)

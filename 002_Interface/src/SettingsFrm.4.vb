@@ -11,12 +11,11 @@ Partial Public Class SettingsFrm
                 Exit Sub
             End If
 
-            Dim myID As Long
             Dim TestMessage As String = "Healthmonitor NET SEND Notification Test Completed Succesful !"
             ' Quotes are stripped from the receiver so it stays a single quoted argument to
             ' net send. Shell returns right away and does not wait for the command, so a
             ' failed delivery is not reported here.
-            myID = Shell("net send """ & Replace(TextBox4.Text, """", "") & """ """ & TestMessage & """", AppWinStyle.Hide)
+            Shell("net send """ & Replace(TextBox4.Text, """", "") & """ """ & TestMessage & """", AppWinStyle.Hide)
         Catch ex As Exception
             MsgBox("Failed to send message" & vbCrLf & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "HealthMonitor Interface")
         End Try
@@ -151,8 +150,7 @@ Partial Public Class SettingsFrm
     Private Sub SettingsFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
-            Dim services, service As Object
-            Dim servicestartup, serviceenabled As Boolean
+            Dim services As Object
             Dim serviceNode As TreeNode
 
             Me.Label15.Text = "All the checks are scheduled with the specific parameters, every time a check hit a threshold, " & _
@@ -170,11 +168,8 @@ Partial Public Class SettingsFrm
             "- change notification parameters" & vbCrLf & vbCrLf & vbCrLf & _
             "If you enable the following check, the interface will start inconified every time a user logon"
 
-            Dim filtertype As String
-            Dim filtervalue As String
-            Dim filtercount, timeout, timevalue As Integer
-            Dim tmpQuery() As String
-            Dim childNode, IDNode, SourceNode, CategoryNode, TypeNode, MessageNode, FileNameIterator As System.Windows.Forms.TreeNode
+            Dim filtercount As Integer
+            Dim childNode, IDNode, SourceNode, CategoryNode, TypeNode, MessageNode As System.Windows.Forms.TreeNode
 
             Me.TxtFrom.Text = Parameters.NotificationSender
             Me.TxtFromName.Text = Parameters.NotificationSenderName
@@ -495,8 +490,8 @@ Partial Public Class SettingsFrm
         ' This runs after Closing, so the service start type has already been written when
         ' needed. A device a test left started is stopped, freeing its port.
         If device IsNot Nothing Then device.Stop()
-        Main.form1.Dispose()
-        Main.form1 = Nothing
+        Main.SettingsForm.Dispose()
+        Main.SettingsForm = Nothing
     End Sub
 
     ''' <summary>

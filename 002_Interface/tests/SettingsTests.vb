@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The settings program's jobs, through its own module and windows, on Mono's registry.
+''' The settings program, through its own module and windows, on Mono's registry.
 ''' </summary>
 Public Class SettingsTests
     Implements IDisposable
@@ -39,7 +39,7 @@ Public Class SettingsTests
     Private Shared Function OpenSettings() As SettingsFrm
         Main.ShowSettings(Nothing, Nothing)
         Application.DoEvents()
-        Return Main.form1
+        Return Main.SettingsForm
     End Function
 
     Private Shared Sub Leave(box As Control)
@@ -218,7 +218,7 @@ Public Class SettingsTests
         Using Key = Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\HealthMonitor")
             Assert.Equal(4, Key.GetValue("Start"))
         End Using
-        Assert.Null(Main.form1)
+        Assert.Null(Main.SettingsForm)
     End Sub
 
     <Fact>
@@ -334,7 +334,7 @@ Public Class SettingsTests
             Assert.Equal("+4912345", Sent.PhoneNumber)
             Assert.Equal("Healthmonitor SMS Notification Test Completed Succesful !", Sent.Text)
         Finally
-            If Main.form1 IsNot Nothing AndAlso Main.form1.device IsNot Nothing Then Main.form1.device.Stop()
+            If Main.SettingsForm IsNot Nothing AndAlso Main.SettingsForm.device IsNot Nothing Then Main.SettingsForm.device.Stop()
             Threading.Thread.Sleep(1500) ' the device's aborted threads end once their serial read returns
             Modem.Kill()
         End Try
@@ -386,7 +386,7 @@ Public Class SettingsTests
         Parameters.writeParameters()
 
         Main.ShowImportExport(Nothing, Nothing)
-        Dim Export = Main.form3
+        Dim Export = Main.ImportExportForm
         Export.CheckBox8.Checked = False
         ChooseFile(Export.SaveFileDialog1, FileName)
         Using Answers As New Dialogs({"OK"})
@@ -400,7 +400,7 @@ Public Class SettingsTests
 
         Parameters.DiskThreshold = 5
         Main.ShowImportExport(Nothing, Nothing)
-        Dim Import = Main.form3
+        Dim Import = Main.ImportExportForm
         Using Answers As New Dialogs({"Cancel"}, {"OK"})
             ChooseFile(Import.OpenFileDialog1, FileName)
             Import.RadioButton2.Checked = True
@@ -411,7 +411,7 @@ Public Class SettingsTests
         End Using
         Assert.Equal(33, Parameters.DiskThreshold)
         Assert.True(Import.IsDisposed)
-        Assert.True(Main.form1.ApplyButton.Enabled)
+        Assert.True(Main.SettingsForm.ApplyButton.Enabled)
     End Sub
 
     <Fact>
@@ -420,7 +420,7 @@ Public Class SettingsTests
         File.WriteAllText(FileName, "RunOnStartup=True")
         Parameters.loadDefaultParameters()
         Main.ShowImportExport(Nothing, Nothing)
-        Dim Import = Main.form3
+        Dim Import = Main.ImportExportForm
 
         Using Answers As New Dialogs({"Cancel"}, {"OK"})
             ChooseFile(Import.OpenFileDialog1, FileName)

@@ -119,23 +119,22 @@ namespace GsmLink
 		{
 			// Any value outside the three listed cases falls through with "MT", so an unknown
 			// storage selects the same memory as Both.
-			string st = "MT";
+			string memory = "MT";
 			switch(storage)
 			{
 				case MessageStorage.Both:
-					st = "MT";
+					memory = "MT";
 					break;
 				case MessageStorage.Device:
-					st = "ME";
+					memory = "ME";
 					break;
 				case MessageStorage.Sim:
-					st = "SM";
+					memory = "SM";
 					break;
 			}
 			// The memory name is wrapped in double quotes; for example Sim yields AT+CPMS="SM"
 			// followed by CR.
-			string mc = $"AT+CPMS=\"{st}\"{CR}";
-			return mc;
+			return $"AT+CPMS=\"{memory}\"{CR}";
 		}
 		
 		/// <summary>
@@ -146,8 +145,7 @@ namespace GsmLink
 		{
 			// The enum's numeric value is sent, not its name, so the MessageStatus values must
 			// match the codes the modem expects.
-			string cmd = $"AT+CMGL={(int)status}{CR}";
-			return cmd;
+			return $"AT+CMGL={(int)status}{CR}";
 		}
 
 		/// <summary>
@@ -157,8 +155,7 @@ namespace GsmLink
 		public static string CMGR(int index)
 		{
 			// The index is written unchecked; zero or negative values reach the modem as given.
-			string cmd = $"AT+CMGR={index}{CR}";
-			return cmd;
+			return $"AT+CMGR={index}{CR}";
 		}
 
 		/// <summary>
@@ -167,8 +164,7 @@ namespace GsmLink
 		/// <param name="index">indeks</param>
 		public static string CMGD(int index)
 		{
-			string cmd = $"AT+CMGD={index}{CR}";
-			return cmd;
+			return $"AT+CMGD={index}{CR}";
 		}
 
 		/// <summary>
@@ -179,8 +175,7 @@ namespace GsmLink
 		{
 			// Only the length is sent here; the message body and the CTRL_Z terminator must follow
 			// after the PROMPT token comes back.
-			string cmd = $"AT+CMGS={length}{CR}";
-			return cmd;
+			return $"AT+CMGS={length}{CR}";
 		}
 		#endregion
 	}

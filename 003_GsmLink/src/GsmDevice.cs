@@ -877,7 +877,7 @@ namespace GsmLink
 			// With AutoSendReceive set, every overload without a queued argument only appends to
 			// the outbox. The call then returns true before anything is sent, and the result
 			// arrives through the SendMessageSucceeded or SendMessageFailed events.
-			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive ? true : false;
+			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive;
 			return this.SendMessage(message, queued);
 		}
 
@@ -924,14 +924,14 @@ namespace GsmLink
 							// Each step waits up to one second and the whole exchange up to
 							// twenty, because the network ACK for a submit can arrive well after
 							// the prompt.
-							string result1 = this.commDriver.Transact(command, terminators, expected, out response, TimeSpan.FromSeconds(1), TimeSpan.FromSeconds(20));
+							string reply = this.commDriver.Transact(command, terminators, expected, out response, TimeSpan.FromSeconds(1), TimeSpan.FromSeconds(20));
 							// check whether the device acknowledged to correctly send the message
-							if (Regex.IsMatch(result1, ATCommands.OK)) result = true;
+							if (Regex.IsMatch(reply, ATCommands.OK)) result = true;
 							// if sending the message was not successful
 							if (!result)
 							{
 								// no response from the device, give up
-								if (result1 == "") break;
+								if (reply == "") break;
 
 								// check whether the device is still connected
 								this.CheckDeviceStatus();
@@ -995,7 +995,7 @@ namespace GsmLink
 		/// <returns>true if operation succeeds, otherwise false.</returns>
 		public bool SendMessage(string phoneNumber, string text)
 		{
-			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive ? true : false;
+			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive;
 			return this.SendMessage(phoneNumber, text, queued);
 		}
 
@@ -1025,7 +1025,7 @@ namespace GsmLink
 		public bool SendMessage(string phoneNumber, byte[] data)
 		{
 			// send the message
-			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive ? true : false;
+			bool queued = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive;
 			return SendMessage(phoneNumber, data, queued);
 		}
 
@@ -1054,7 +1054,7 @@ namespace GsmLink
 		public SmsMessage[] GetMessages(MessageStatus status)
 		{
 			// local member fromCache set according to asynchronous flag
-			bool fromCache = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive ? true : false;
+			bool fromCache = (this.syncOptions & SyncOptions.AutoSendReceive) == SyncOptions.AutoSendReceive;
 			// call main method
 			return this.GetMessages(status, fromCache);
 		}
@@ -1132,11 +1132,11 @@ namespace GsmLink
 						// A message record is the header "index,status,...,length", then CRLF, the
 						// hex PDU, and CRLF. Only records that have this complete shape are
 						// counted, so a truncated final record is skipped.
-						string result1 = ATCommands.CRLF + @"[\d|A-F|a-f]+" + ATCommands.CRLF;
-						string result2 = @"\d+,\d+,.*,\d+";
-						string result = result2 + result1;
+						string pduPattern = ATCommands.CRLF + @"[\d|A-F|a-f]+" + ATCommands.CRLF;
+						string headerPattern = @"\d+,\d+,.*,\d+";
+						string recordPattern = headerPattern + pduPattern;
 						// check the integrity of the response
-						MatchCollection matches = Regex.Matches(response, result);
+						MatchCollection matches = Regex.Matches(response, recordPattern);
 						if (matches.Count > 0)
 						{
 							// set the length of the message array
@@ -1145,9 +1145,9 @@ namespace GsmLink
 							for (int i = 0; i < matches.Count; i++) 
 							{
 								// retrieve message info
-								Match m = Regex.Match(matches[i].Value, result2);
+								Match m = Regex.Match(matches[i].Value, headerPattern);
 								// retrieve pdu string of the message
-								Match p = Regex.Match(matches[i].Value, result1);
+								Match p = Regex.Match(matches[i].Value, pduPattern);
 	
 								// get the part of the string containing index and status
 								string info = m.Value;
@@ -1266,7 +1266,7 @@ namespace GsmLink
 					if (message != null) result = true;
 				}
 				// delete the message at the specified position in the GSM device SIM memory
-				if (!verify || verify && result != false)
+				if (!verify || result)
 				{
 					string response = this.CommDriver.Transact(ATCommands.CMGD(index), ATCommands.END_TOKENS, TimeSpan.FromSeconds(5));
 					result = Regex.IsMatch(response, ATCommands.OK);

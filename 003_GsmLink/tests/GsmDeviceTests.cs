@@ -11,7 +11,7 @@ using Xunit;
 namespace GsmLink.Tests
 {
 	/// <summary>
-	/// GsmDevice over the serial port and the modem stand-in (G1 to G4).
+	/// GsmDevice over the serial port and the modem stand-in.
 	/// </summary>
 	public class GsmDeviceTests : ModemFixture
 	{

@@ -345,7 +345,7 @@ namespace GsmLink.Comm
 		{
 			StringBuilder sb = new StringBuilder();
 
-			string s = "";
+			string response = "";
 			if (isStarted)
 			{
 				string tokens = "";
@@ -388,7 +388,7 @@ namespace GsmLink.Comm
 
 					} while (!Regex.IsMatch(sb.ToString(), tokens) && duration < timeout);
 				}
-				s = sb.ToString();
+				response = sb.ToString();
 			}
 			else
 			{
@@ -397,7 +397,7 @@ namespace GsmLink.Comm
 				throw new ApplicationException ( msg );
 			}
 
-			return s;
+			return response;
 		}
 
 		/// <summary>

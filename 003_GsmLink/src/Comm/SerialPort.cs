@@ -682,14 +682,14 @@ namespace GsmLink.Comm
 
 			// Build new DCB from properties
 			// See Win32 documentation for more information...
-			String fmstr3 = "baud={0} parity={1} data={2} stop={3}{4}";
+			String dcbFormat = "baud={0} parity={1} data={2} stop={3}{4}";
 			// With the defaults this gives "baud=19200 parity=N data=8 stop=1"; the data count is
 			// the numeric value of the DataBits enum member.
-			String dcbMap = String.Format(fmstr3,
+			String dcbDefinition = String.Format(dcbFormat,
 				this.baudRate, parityChar, (int)this.dataBits, stopBitString, FlowControlString(this.flowControl));
 			// BuildCommDCB only changes the fields named in the string, so the rest of the DCB
 			// read by GetCommState is kept.
-			bRet = SerialCommAPI.BuildCommDCB(dcbMap, ref this.dcb);
+			bRet = SerialCommAPI.BuildCommDCB(dcbDefinition, ref this.dcb);
 			if (!bRet)
 			{
 				throw this.SetupFailed("Cannot build Device Control Block for serial port.");

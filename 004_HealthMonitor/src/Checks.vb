@@ -6,7 +6,7 @@ Imports System.Text.RegularExpressions
 Module Checks
     'Check Disk
     Public Function checkDisk(ByVal DiskCheckTypePar As String, ByVal DiskThresholdPar As Long) As String
-        Dim TotalSize, FreeSpace, PercentageFree, PercentageUsed As Object
+        Dim TotalSize, FreeSpace, UsedSpace, PercentageUsed As Object
         Dim Status As String
         Dim WmiQueryString As String = "SELECT * FROM Win32_LogicalDisk WHERE DriveType = 3"
         Dim returnValue As String = "OK"
@@ -21,11 +21,11 @@ Module Checks
                 '***** Calculations
                 FreeSpace = objItem.FreeSpace / 1048576
                 TotalSize = objItem.Size / 1048576
-                PercentageFree = TotalSize - FreeSpace
+                UsedSpace = TotalSize - FreeSpace
                 ' Size and FreeSpace are in bytes, and dividing by 1048576 gives MB. With
-                ' TotalSize 100000 and FreeSpace 25000, PercentageFree is 75000 MB and
+                ' TotalSize 100000 and FreeSpace 25000, UsedSpace is 75000 MB and
                 ' PercentageUsed is 75.
-                PercentageUsed = (PercentageFree / TotalSize) * 100
+                PercentageUsed = (UsedSpace / TotalSize) * 100
                 '*****
 
                 'Check Logical Disk
@@ -103,10 +103,9 @@ Module Checks
             EventClass = objWMIService.ExecNotificationQuery("select * from __InstanceCreationEvent " & _
                  " where TargetInstance isa  'Win32_NTLogEvent'")
 
-            Dim ncnt As Integer = 0
-            ' ncnt never changes, so the loop runs until NextEvent or later code throws. Only then
-            ' does the function return, giving the last mail built or Nothing if none was built.
-            While ncnt = 0
+            ' The loop runs until NextEvent or later code throws. Only then does the function
+            ' return, giving the last mail built or Nothing if none was built.
+            While True
 
                 ' NextEvent blocks until a new event log entry is created, so this call holds its
                 ' thread indefinitely.
@@ -116,19 +115,19 @@ Module Checks
 
                 ' WMI returns absent properties as VT_NULL, which late binding delivers as DBNull,
                 ' so each one gets a placeholder before use.
-                If IsDBNull(objItem.CategoryString) = True Then
+                If IsDBNull(objItem.CategoryString) Then
                     Category = "None"
                 Else
                     Category = objItem.CategoryString
                 End If
 
-                If IsDBNull(objItem.User) = True Then
+                If IsDBNull(objItem.User) Then
                     User = "N/A"
                 Else
                     User = objItem.User
                 End If
 
-                If IsDBNull(objItem.Message) = True Then
+                If IsDBNull(objItem.Message) Then
                     message = "N/A"
                 Else
                     message = objItem.Message
@@ -292,13 +291,13 @@ Module Checks
             Case "Accurate"
                 Occurrences = 3
         End Select
-        Dim DummyCPUValue As String
-        returnValue = checkCPUNow(CPUThresholdPar, DummyCPUValue)
+        Dim CPUValue As String
+        returnValue = checkCPUNow(CPUThresholdPar, CPUValue)
         ' Resampling happens only while the load stays over the threshold, 5 seconds apart.
         ' Accurate therefore waits up to 10 seconds before reporting.
         While Occurrences > 1 And returnValue <> "OK"
             System.Threading.Thread.Sleep(5000)
-            returnValue = checkCPUNow(CPUThresholdPar, DummyCPUValue)
+            returnValue = checkCPUNow(CPUThresholdPar, CPUValue)
             Occurrences -= 1
         End While
         ' The caller gets the message text or "OK", while the log receives "Error" or the
@@ -309,8 +308,8 @@ Module Checks
 
         End If
         If MSSQLEnabled Then
-            ' DummyCPUValue holds the load of the last processor read in the last sample.
-            MSSQLLoggingObj.Log_CheckCPU(HostName, DummyCPUValue, CPUCheckTypePar, returnValue)
+            ' CPUValue holds the load of the last processor read in the last sample.
+            MSSQLLoggingObj.Log_CheckCPU(HostName, CPUValue, CPUCheckTypePar, returnValue)
         End If
         Return StatusString
     End Function
@@ -398,7 +397,7 @@ Module Checks
     'Check Memory
     Public Function checkMemory(ByVal MemoryCheckTypePar As String, ByVal MemoryThresholdPar As Long) As String
         Dim WmiQueryString As String = "SELECT * FROM Win32_OperatingSystem"
-        Dim TotalSize, AvailableMemory, PercentageFree, PercentageUsed As Object
+        Dim TotalSize, AvailableMemory, UsedMemory, PercentageUsed As Object
         Dim Status As String
         Dim returnValue As String = "OK"
 
@@ -413,8 +412,8 @@ Module Checks
                 ' MB, and with 2048 MB free PercentageUsed is 75.
                 TotalSize = objItem.TotalVisibleMemorySize / 1024
                 AvailableMemory = objItem.FreePhysicalMemory / 1024
-                PercentageFree = TotalSize - AvailableMemory
-                PercentageUsed = (PercentageFree / TotalSize) * 100
+                UsedMemory = TotalSize - AvailableMemory
+                PercentageUsed = (UsedMemory / TotalSize) * 100
                 '*****
                 If MemoryCheckTypePar = "Percentage" Then
                     ' As with disks, the percentage threshold is the minimum percent free, and the

@@ -5,15 +5,12 @@ Module Conversion
     ''' </summary>
     Public Function ConvWMIDate(ByVal WMIDateTime)
         Dim strYear, strMonth, strDay As String
-        Dim varWMIDate
 
         strYear = Mid(WMIDateTime, 1, 4)
         strMonth = Mid(WMIDateTime, 5, 2)
         strDay = Mid(WMIDateTime, 7, 2)
 
-        varWMIDate = strMonth & "/" & strDay & "/" & strYear
-
-        Return varWMIDate
+        Return strMonth & "/" & strDay & "/" & strYear
     End Function
 
     Public Function ConvWMITime(ByVal WMIDateTime)

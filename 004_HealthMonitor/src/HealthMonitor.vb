@@ -294,24 +294,24 @@ Public Class HealthMonitor
 
     Private Sub SubmitCheckServices()
         Dim ServiceFilter, CheckServiceStatus As String
-        Dim TempCount, k1 As Integer
+        Dim TempCount, HasTerm As Integer
         Try
 
             TempCount = 0
             ServiceFilter = ""
-            k1 = 0
+            HasTerm = 0
 
             ' The loop is inclusive, so NumOfService is the last index rather than a count. Row 0
-            ' holds the "1" selection flag and row 1 the display name. k1 keeps OR off the first
-            ' term; for services A and B the filter is " DisplayName ='A' OR DisplayName='B'".
+            ' holds the "1" selection flag and row 1 the display name. HasTerm keeps OR off the
+            ' first term; for services A and B the filter is " DisplayName ='A' OR DisplayName='B'".
             For TempCount = 0 To NumOfService
-                If ServiceArray(0, TempCount) = "1" And k1 = 1 Then
+                If ServiceArray(0, TempCount) = "1" And HasTerm = 1 Then
                     ' Backslashes are doubled before quotes are escaped; in the reverse order, the
                     ' backslash added in front of each quote would be doubled again.
                     ServiceFilter = ServiceFilter & " OR DisplayName='" & Replace(Replace(ServiceArray(1, TempCount), "\", "\\"), "'", "\'") & "'"
-                ElseIf ServiceArray(0, TempCount) = "1" And k1 = 0 Then
+                ElseIf ServiceArray(0, TempCount) = "1" And HasTerm = 0 Then
                     ServiceFilter = ServiceFilter & " DisplayName ='" & Replace(Replace(ServiceArray(1, TempCount), "\", "\\"), "'", "\'") & "'"
-                    k1 = 1
+                    HasTerm = 1
                 Else
                 End If
             Next

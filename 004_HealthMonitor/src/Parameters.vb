@@ -1,4 +1,3 @@
-Imports GsmComm.PduConverter
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.IO
@@ -34,7 +33,7 @@ Module Parameters
 
 
         Dim oKey As Microsoft.Win32.RegistryKey
-        Dim testvar, ServiceArrayList, EventArrayList
+        Dim oReg, ServiceArrayList, EventArrayList
         Dim FileArrayList() As String
         Dim strValueName
         Dim FilterCounter, FoldersNumber, FilePatternsNumber As Integer
@@ -104,9 +103,9 @@ Module Parameters
         ServiceCheckEnabled = objWSH.RegRead("HKLM\SOFTWARE\HealthMonitor\CheckService\ServiceCheckEnabled")
         ' WSH RegRead cannot list the values under a key, so WMI StdRegProv enumerates the names.
         ' Each value is then read through WSH by path.
-        testvar = GetObject("winmgmts:root\default:StdRegProv")
+        oReg = GetObject("winmgmts:root\default:StdRegProv")
         ' -2147483646 is the StdRegProv code for HKEY_LOCAL_MACHINE.
-        testvar.EnumValues(-2147483646, "SOFTWARE\HealthMonitor\CheckService\ServiceList", ServiceArrayList)
+        oReg.EnumValues(-2147483646, "SOFTWARE\HealthMonitor\CheckService\ServiceList", ServiceArrayList)
         FilterCounter = 0
         ' ServiceArray has fixed bounds 0 to 150, so more than 151 service entries overflow it and
         ' the load fails. A key without values gives no list, and so no service.

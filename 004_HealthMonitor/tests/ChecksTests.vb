@@ -1,5 +1,5 @@
 ''' <summary>
-''' The service's checks (S2 to S8), through its own modules and timers.
+''' The service's checks, through its own modules and timers.
 ''' </summary>
 Public Class ChecksTests
     Inherits ServiceFixture

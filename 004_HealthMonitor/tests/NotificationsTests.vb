@@ -1,5 +1,5 @@
 ''' <summary>
-''' The notification engine (S9), the event check (S6) and the service's start and stop (S1).
+''' The notification engine, the event check and the service's start and stop.
 ''' </summary>
 Public Class NotificationsTests
     Inherits ServiceFixture

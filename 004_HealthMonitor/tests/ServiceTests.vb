@@ -1,5 +1,5 @@
 ''' <summary>
-''' S1: the service started and stopped by mono-service, on settings saved by the settings program.
+''' The service started and stopped by mono-service, on settings saved by the settings program.
 ''' </summary>
 Public Class ServiceTests
     Inherits ServiceFixture

@@ -363,7 +363,7 @@ Public Class MSSQLLogging
         End Get
     End Property
 
-    'Public LastLog ReadOnly Property
+    'Public ErrorLog ReadOnly Property
     Public ReadOnly Property ErrorLog() As String
         Get
             ' Holds the text of the latest caught exception and is never reset, so a value here
